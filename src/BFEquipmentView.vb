@@ -89,8 +89,8 @@ Public Class BFEquipmentView
         Get
             Dim tP As cPregnancy = Nothing
             If bsPregnancy IsNot Nothing Then
-                If bsPregnancy.Current IsNot Nothing Then
-                    tP = CType(bsPregnancy.Current, cPregnancy)
+                If CurrentOf(bsPregnancy) IsNot Nothing Then
+                    tP = CType(CurrentOf(bsPregnancy), cPregnancy)
                 End If
             End If
             Return tP
@@ -101,8 +101,8 @@ Public Class BFEquipmentView
         Get
             Dim tS As cBreastPump = Nothing
             If bsBreastPump IsNot Nothing Then
-                If bsBreastPump.Current IsNot Nothing Then
-                    tS = CType(bsBreastPump.Current, cBreastPump)
+                If CurrentOf(bsBreastPump) IsNot Nothing Then
+                    tS = CType(CurrentOf(bsBreastPump), cBreastPump)
                 End If
             End If
             Return tS
@@ -126,8 +126,8 @@ Public Class BFEquipmentView
         Get
             Dim tS As cBFSupply = Nothing
             If bsbfSupply IsNot Nothing Then
-                If bsbfSupply.Current IsNot Nothing Then
-                    tS = CType(bsbfSupply.Current, cBFSupply)
+                If CurrentOf(bsbfSupply) IsNot Nothing Then
+                    tS = CType(CurrentOf(bsbfSupply), cBFSupply)
                 End If
             End If
             Return tS
@@ -138,8 +138,8 @@ Public Class BFEquipmentView
 #Region "General view methods"
     ''' <summary>
     ''' Rebuilds the binding chain bsParticipant → bsPregnancy → bsBreastPump → bsbfSupply. Each
-    ''' child follows its parent's Current. The sources are first pointed at type placeholders so
-    ''' the chain is rebuilt from the top.
+    ''' child follows its parent's Current. The sources are first pointed at Nothing (Mono takes no
+    ''' type placeholder with a DataMember) so the chain is rebuilt from the top.
     ''' </summary>
     Public Sub BindData() Implements IBFEquipmentView.BindData
 
@@ -149,8 +149,8 @@ Public Class BFEquipmentView
         ' While _bBindData is False, the selection handlers ignore the transient changes caused by
         ' rewiring.
         _bBindData = False
-        bsBreastPump.DataSource = GetType(cPregnancy)
-        bsPregnancy.DataSource = GetType(cParticipant)
+        bsBreastPump.DataSource = Nothing
+        bsPregnancy.DataSource = Nothing
         bsPregnancy.DataMember = "cPregnancyList"
         bsPregnancy.DataSource = bsParticipant
         bsBreastPump.DataMember = "cBreastPumpList"
@@ -567,6 +567,7 @@ Public Class BFEquipmentView
     End Sub
 
     Private Sub bsPregnancy_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles bsPregnancy.PositionChanged
+        If _presenter Is Nothing Then Return ' Mono raises list events inside InitializeComponent
 
         ValueSaved = False
         If CurrentBreastPump IsNot Nothing Then
@@ -577,6 +578,7 @@ Public Class BFEquipmentView
         End If
     End Sub
     Private Sub bsParticipant_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles bsParticipant.PositionChanged
+        If _presenter Is Nothing Then Return ' Mono raises list events inside InitializeComponent
         ValueSaved = False
         ' The combos are rebuilt before BindValues reads from their lists.
         BindComboItems()
@@ -1620,6 +1622,7 @@ Public Class BFEquipmentView
 #End Region
 
     Private Sub bsBreastPump_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles bsBreastPump.PositionChanged
+        If _presenter Is Nothing Then Return ' Mono raises list events inside InitializeComponent
 
 
         SetAccess(CurrentBreastPump)
@@ -1685,7 +1688,7 @@ Public Class BFEquipmentView
     Public ReadOnly Property CurrentBoundParticipant As cParticipant Implements IBFEquipmentView.CurrentBoundParticipant
         Get
             ' Nothing when the participant source has no current item.
-            Return CType(bsParticipant.Current, cParticipant)
+            Return CType(CurrentOf(bsParticipant), cParticipant)
         End Get
     End Property
 

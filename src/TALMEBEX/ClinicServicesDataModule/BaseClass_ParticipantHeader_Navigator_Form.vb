@@ -172,9 +172,18 @@ Namespace TALMEBEX.ClinicServicesDataModule
         ''' </summary>
         Public ReadOnly Property CurrentParticipant() As cParticipant
             Get
-                Return TryCast(bsParticipant.Current, cParticipant)
+                Return TryCast(CurrentOf(bsParticipant), cParticipant)
             End Get
         End Property
+
+        ''' <summary>
+        ''' The source's current item. Mono's BindingSource.Current throws while a reset list has not
+        ''' moved its position onto the new items yet; .NET has the first item current then.
+        ''' </summary>
+        Protected Shared Function CurrentOf(ByVal source As BindingSource) As Object
+            If source Is Nothing OrElse source.Count = 0 Then Return Nothing
+            Return source(Math.Min(Math.Max(source.Position, 0), source.Count - 1))
+        End Function
 #End Region
 
 #Region "Methods"
