@@ -155,8 +155,9 @@ Public Class BFEquipmentView
         bsPregnancy.DataSource = bsParticipant
         bsBreastPump.DataMember = "cBreastPumpList"
         bsBreastPump.DataSource = bsPregnancy
-        bsbfSupply.DataMember = "cBFSupplyList"
+        ' The source goes before the member: Mono checks the member against the designer's type.
         bsbfSupply.DataSource = bsBreastPump
+        bsbfSupply.DataMember = "cBFSupplyList"
         ' Runs after the chain is rebuilt, so CurrentBreastPump resolves to the bound pump.
         BindBfSupplyCategory()
         Me.baseNavigatorUserControl.DisplayMember = "EffectiveDtString"
