@@ -19,7 +19,7 @@ Public Class ScreenFixture
     Public ReadOnly View As BFEquipmentView
 
     Public Sub New()
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "clinic-data.json"), DataFile, True)
+        File.Copy(Path.Combine(Path.GetDirectoryName(GetType(ScreenFixture).Assembly.Location), "clinic-data.json"), DataFile, True)
         Root = ShellApplication.CreateWorkItem(DataFile)
         Shell = ShellApplication.OpenShell(Root)
         View = CType(Shell.pnlWorkspace.Controls(0), BFEquipmentView)
@@ -32,6 +32,27 @@ Public Class ScreenFixture
             Return Root.Services.Get(Of IClinicServicesDataModuleService)().BenefitFamily
         End Get
     End Property
+
+    ''' <summary>The screen's presenter, as the builder made it.</summary>
+    Public ReadOnly Property Presenter() As BFEquipmentViewPresenter
+        Get
+            Return CType(Member("_presenter"), BFEquipmentViewPresenter)
+        End Get
+    End Property
+
+    ''' <summary>A non-public member of the view or its base screen (fields and WithEvents controls).</summary>
+    Public Function Member(ByVal name As String) As Object
+        Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Dim type As Type = View.GetType()
+        While type IsNot Nothing
+            Dim prop As PropertyInfo = type.GetProperty(name, flags Or BindingFlags.DeclaredOnly)
+            If prop IsNot Nothing Then Return prop.GetValue(View, Nothing)
+            Dim field As FieldInfo = type.GetField(name, flags Or BindingFlags.DeclaredOnly)
+            If field IsNot Nothing Then Return field.GetValue(View)
+            type = type.BaseType
+        End While
+        Throw New ArgumentException(name)
+    End Function
 
     ''' <summary>The view's control of that name.</summary>
     Public Function Find(Of T As Control)(ByVal name As String) As T

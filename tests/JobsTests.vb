@@ -1,0 +1,272 @@
+Imports System.IO
+Imports Microsoft.Practices.CompositeUI.EventBroker
+Imports TALMEBEX.Backend
+Imports TALMEBEX.Infrastructure.Interface
+Imports TALMEBEX.Infrastructure.Control
+Imports TALMEBEX.ClinicServicesDataModule.Interface.BusinessEntities
+Imports TALMEBEX.Services.SystemAdministration.BusinessObjects
+Imports Xunit
+
+''' <summary>
+''' The BF Equipment jobs, each through the screen as the shell opens it on a copy of the data file.
+''' </summary>
+Public Class JobsTests
+
+    Private Shared Function Participant(ByVal screen As ScreenFixture) As cParticipant
+        Return screen.View.CurrentParticipant
+    End Function
+
+    ''' <summary>Moves to the current pregnancy record (the second), whose pump is issued.</summary>
+    Private Shared Sub ToCurrentPregnancy(ByVal screen As ScreenFixture)
+        screen.Click("baseNavigatorUserControl", ">")
+    End Sub
+
+    ''' <summary>Adds a pump and picks the first category, type and available serial number.</summary>
+    Private Shared Function AddPump(ByVal screen As ScreenFixture) As cBreastPump
+        ToCurrentPregnancy(screen)
+        screen.Click("baseNavigatorBreastPump", "&Add")
+        screen.Pick("cboCategory", 1)
+        screen.Pick("cboType", 1)
+        screen.Pick("cboSerialNumber", 1)
+        Return screen.View.CurrentBreastPump
+    End Function
+
+    Private Shared Sub Save(ByVal screen As ScreenFixture)
+        screen.Click("btnSave")
+    End Sub
+
+    <Fact>
+    Public Sub OpensTheFamilyWithPumpRecordAndFooter()
+        Using screen As New ScreenFixture
+            Assert.Equal("Elena", Participant(screen).FirstName)
+            Assert.Equal("Breast Pumps", screen.Find(Of ComboBox)("cboCategory").Text)
+            Assert.False(String.IsNullOrEmpty(screen.Find(Of ComboBox)("cboSerialNumber").Text))
+            Assert.False(String.IsNullOrEmpty(screen.Find(Of Label)("lblRental").Text))
+            Assert.Equal("Returned", screen.Find(Of ComboBox)("cboSerInvReason").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MovesBetweenPregnancyRecordsAndParticipants()
+        Using screen As New ScreenFixture
+            Dim first As cBreastPump = screen.View.CurrentBreastPump
+            ToCurrentPregnancy(screen)
+            Assert.NotSame(first, screen.View.CurrentBreastPump)
+            Assert.Equal(1, screen.Find(Of DataGridView)("grdNonSerializedItems").RowCount)
+            Assert.Equal(String.Empty, screen.Find(Of ComboBox)("cboSerInvReason").Text)
+            screen.Click("bngPrimary", ">")
+            Assert.True(Participant(screen).IsInfant)
+            Assert.Null(screen.View.CurrentPregnancy)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddsAPumpWithAnIssuedHistoryOfAnAvailableItem()
+        Using screen As New ScreenFixture
+            Dim pumps As Integer = 0
+            ToCurrentPregnancy(screen)
+            pumps = screen.View.CurrentPregnancy.cBreastPumpList.Count
+            Dim pump As cBreastPump = AddPump(screen)
+            Assert.Equal(pumps + 1, screen.View.CurrentPregnancy.cBreastPumpList.Count)
+            Assert.True(pump.isNew)
+            Dim offered = CType(screen.Find(Of WICComboBox)("cboSerialNumber").MyActiveList, IEnumerable).Cast(Of Object)().Skip(1) _
+                .Select(Function(i) CStr(i.ProductSerialNr)).ToList()
+            Assert.Contains("EP-1003", offered)                 ' returned: offered again
+            Assert.DoesNotContain("EP-1004", offered)           ' another clinic's
+            Dim issued = Participant(screen).cSerializedInventoryItemHistoryList.Single(Function(h) h.ID = pump.SIIHIssued_ID.Value)
+            Assert.Equal("ISSD", issued.TransactionTypeCd)
+            Assert.Equal(pump.ItemId, issued.SII_ID)
+            Assert.True(Participant(screen).HasOutstandingSerializedItem)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RecordsADispositionOnSave()
+        Using screen As New ScreenFixture
+            ToCurrentPregnancy(screen)
+            Dim pump As cBreastPump = screen.View.CurrentBreastPump
+            screen.Click("baseNavigatorBreastPump", "&Edit")
+            Dim reasons As WICComboBox = screen.Find(Of WICComboBox)("cboSerInvReason")
+            screen.Pick("cboSerInvReason", reasons.Items.Cast(Of Object)().ToList().FindIndex(Function(c) c.AssignedCd = "LOST"))
+            Assert.True(screen.Find(Of Label)("lblDate").Text.StartsWith("*"))
+            CType(screen.Find(Of WICDateTimePicker)("dtDate"), DateTimePicker).Value = New Date(2026, 11, 30)
+            screen.Find(Of TextBox)("txtComment").Text = "Lost on the bus"
+            screen.View.SetFocus()
+            Save(screen)
+            Dim disposition = Participant(screen).cSerializedInventoryItemHistoryList.Single(Function(h) h.ID = pump.SIIHDisposition_ID.Value)
+            Assert.Equal("LOST", disposition.TransactionTypeCd)
+            Assert.Equal("Lost on the bus", disposition.Comment)
+            Assert.Contains("LOST", File.ReadAllText(screen.DataFile))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClearingTheCategoryClearsFieldsAndDropsTheIssuedHistory()
+        Using screen As New ScreenFixture
+            Dim pump As cBreastPump = AddPump(screen)
+            Dim issuedId As Guid = pump.SIIHIssued_ID.Value
+            screen.Pick("cboCategory", 0)
+            Assert.Equal(Guid.Empty, pump.ItemId)
+            Assert.Null(pump.SerInvHistoryDueDt)
+            screen.View.UpdateHistoryBeforeSave()
+            Assert.DoesNotContain(Participant(screen).cSerializedInventoryItemHistoryList, Function(h) h.ID = issuedId)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeletesAPumpAfterConfirmation()
+        Using screen As New ScreenFixture
+            ToCurrentPregnancy(screen)
+            Dim pregnancy As cPregnancy = screen.View.CurrentPregnancy
+            Dim pump As cBreastPump = screen.View.CurrentBreastPump
+            ScreenFixture.AnswerNextMessageBox(DialogResult.Yes)
+            screen.Click("baseNavigatorBreastPump", "&Delete")
+            Assert.DoesNotContain(pump, pregnancy.cBreastPumpList)
+            Assert.Contains(pump, pregnancy.cBreastPumpDeletedList)
+            Assert.Equal(pump.cBFSupplyList.Count, 0)
+            Assert.Contains(Participant(screen).cSerializedInventoryItemHistoryDeletedList, Function(h) h.ID = pump.SIIHIssued_ID.Value)
+            Save(screen)
+            Assert.DoesNotContain(pump.ID.ToString(), File.ReadAllText(screen.DataFile))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddsAndRemovesSupplyRows()
+        Using screen As New ScreenFixture
+            ToCurrentPregnancy(screen)
+            Dim pump As cBreastPump = screen.View.CurrentBreastPump
+            screen.Click("baseNavigatorBreastPump", "&Edit")
+            Dim grid As DataGridView = screen.Find(Of DataGridView)("grdNonSerializedItems")
+            screen.Click("btnAddRow")
+            Assert.Equal(2, pump.cBFSupplyList.Count)
+            Assert.Equal(1, grid.CurrentRow.Index)
+            Dim categories As IList = CType(CType(grid.Columns(0), DataGridViewComboBoxColumn).DataSource, IList)
+            Assert.All(categories.Cast(Of Object)().Skip(1), Sub(c) Assert.True(c.BFEquipmentIn AndAlso c.Status = "A"))
+            Dim supply As cBFSupply = pump.cBFSupplyList(1)
+            supply.CategoryId = pump.cBFSupplyList(0).CategoryId
+            supply.NSIT_ID = pump.cBFSupplyList(0).NSIT_ID
+            Assert.NotEmpty(screen.Presenter.GetActiveNonSerializedType(supply.CategoryId.Value))
+            ScreenFixture.AnswerNextMessageBox(DialogResult.Yes)
+            screen.Click("btnRemoveRow")
+            Assert.Equal(1, pump.cBFSupplyList.Count)
+            Assert.Contains(supply, pump.cBFSupplyDeletedList)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShowsMessagesKeepsNavigationOffAndRefusesSave()
+        Using screen As New ScreenFixture
+            ToCurrentPregnancy(screen)
+            screen.Click("baseNavigatorBreastPump", "&Add")
+            Assert.Contains(screen.Messages(), Function(m) m.Contains("BF Equipment"))
+            Assert.False(screen.Find(Of Control)("baseNavigatorUserControl").Enabled)
+            screen.Pick("cboCategory", 1)
+            Assert.Contains("Type is required.", screen.Messages())
+            ScreenFixture.AnswerNextMessageBox(DialogResult.OK)
+            Save(screen)
+            Assert.DoesNotContain(screen.View.CurrentBreastPump.ID.ToString(), File.ReadAllText(screen.DataFile))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CapturesASignatureForANewPump()
+        Using screen As New ScreenFixture
+            Dim pump As cBreastPump = AddPump(screen)
+            Dim images As Integer = screen.Family.cSignatureImageList.Count
+            screen.Click("btnSignature")
+            Dim image As cSignatureImage = screen.Family.cSignatureImageList.Last()
+            Assert.Equal(images + 1, screen.Family.cSignatureImageList.Count)
+            Assert.Equal(image.ID, pump.SI_ID)
+            Assert.Equal("Head of Household", image.PersonType)
+            Assert.NotEmpty(image.CapturedImage)
+            ScreenFixture.AnswerNextMessageBox(DialogResult.Yes)
+            screen.Click("baseNavigatorBreastPump", "&Delete")
+            Assert.DoesNotContain(image, screen.Family.cSignatureImageList)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SavesAndARestartShowsWhatWasSaved()
+        Using screen As New ScreenFixture
+            ToCurrentPregnancy(screen)
+            Dim pumpId As Guid = screen.View.CurrentBreastPump.ID
+            screen.Click("baseNavigatorBreastPump", "&Edit")
+            Dim contact As TextBox = screen.Find(Of TextBox)("txtContact3")
+            contact.Focus()
+            contact.Text = "Aunt Marta 555-0100"
+            screen.View.SetFocus()
+            Save(screen)
+            Assert.Equal(pumpId, screen.View.CurrentBreastPump.ID)
+            Using restarted As New ScreenFixture
+                File.Copy(screen.DataFile, restarted.DataFile, True)
+            End Using
+            Dim server As New ClinicServer(screen.DataFile)
+            Dim family As cBenefitFamily = server.GetBenefitFamily(server.GetBenefitFamilyIds()(0))
+            Assert.Equal("Aunt Marta 555-0100", family.CurrentParticipants(0).cPregnancyList(1).cBreastPumpList(0).Contact3)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosesOnlyWhenTheFamilySaves()
+        Using screen As New ScreenFixture
+            Dim args As New EventArgs(Of Boolean)(False)
+            screen.Root.EventTopics("Close").Fire(Me, args, screen.Root, PublicationScope.Global)
+            Assert.True(args.Data)
+            Assert.True(screen.View.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AreaChangeIsRefusedWhileMessagesStand()
+        Using screen As New ScreenFixture
+            Dim allowed As New EventArgs(Of String, Boolean)("Nutrition", False)
+            screen.Root.EventTopics("ChangingCSUIArea").Fire(Me, allowed, screen.Root, PublicationScope.Global)
+            Assert.True(allowed.Second)
+            ToCurrentPregnancy(screen)
+            screen.Click("baseNavigatorBreastPump", "&Add")
+            Dim refused As New EventArgs(Of String, Boolean)("Nutrition", True)
+            ScreenFixture.AnswerNextMessageBox(DialogResult.OK)
+            screen.Root.EventTopics("ChangingCSUIArea").Fire(Me, refused, screen.Root, PublicationScope.Global)
+            Assert.False(refused.Second)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RefreshesFromOtherScreens()
+        Using screen As New ScreenFixture
+            Participant(screen).MostRecentParticipantStatus.WICStatusCd = "T"
+            screen.Root.EventTopics("ShowOverAgeAndDeceased").Fire(Me, EventArgs.Empty, screen.Root, PublicationScope.Global)
+            Assert.Equal("Terminated", CType(screen.Member("lblWICStatusData"), Label).Text)
+            Dim server As New ClinicServer(screen.DataFile)
+            Dim family As cBenefitFamily = server.GetBenefitFamily(screen.Family.ID)
+            family.CurrentParticipants(0).cPregnancyList(0).cBreastPumpList(0).Contact1 = "Changed elsewhere"
+            server.SaveBenefitFamily(family)
+            screen.Root.EventTopics("RefreshFamily").Fire(Me, EventArgs.Empty, screen.Root, PublicationScope.Global)
+            Assert.Equal("Changed elsewhere", screen.Find(Of TextBox)("txtContact1").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AccessFollowsRightsAndTheParticipant()
+        Using screen As New ScreenFixture
+            Dim nav As NavigatorUserControl = screen.Find(Of NavigatorUserControl)("baseNavigatorBreastPump")
+            ToCurrentPregnancy(screen)
+            Assert.True(CBool(screen.Member("_canAdd")) AndAlso CBool(screen.Member("_canEdit")) AndAlso CBool(screen.Member("_canDelete")))
+            screen.Click("bngPrimary", ">")
+            Assert.False(CBool(screen.Member("_canAdd")) OrElse CBool(screen.Member("_canEdit")) OrElse CBool(screen.Member("_canDelete")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SignaturePadCallsOfThePresenter()
+        Using screen As New ScreenFixture
+            Dim pad As SignaturePadDatasetEntity = screen.Presenter.GetSignaturePadEntity("BFEQ", "SPAN")
+            Assert.NotEmpty(pad.SignaturePadPromptList)
+            Assert.True(screen.Presenter.ValidateSignature(pad))
+            Assert.False(screen.Presenter.ValidateSignature(screen.Presenter.GetSignaturePadEntity("BFEQ", "XXXX")))
+            Assert.Contains("Signature Pad Text is required.", screen.Messages())
+            Assert.Equal(New String() {"REFU", "UNAB", "PADX"}, screen.Presenter.SignatureReasonList.Select(Function(c) c.AssignedCd).ToArray())
+        End Using
+    End Sub
+
+End Class
