@@ -258,6 +258,8 @@ Public Class NavigatorUserControl
     End Sub
 
     Private Sub SourceChanged(ByVal sender As Object, ByVal e As EventArgs)
+        ' Mono leaves the position past the end after a removal; .NET moves it back into the list.
+        If _bindingSource.Count > 0 AndAlso _bindingSource.Position >= _bindingSource.Count Then _bindingSource.Position = _bindingSource.Count - 1
         ResetCurrent()
     End Sub
 

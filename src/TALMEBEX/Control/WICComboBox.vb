@@ -71,6 +71,15 @@ Public Class WICComboBox
     ''' changes; afterwards it rereads the bound value (unbound, the former value is selected again).
     ''' DisplayMember and ValueMember are kept, though a Nothing list clears them.
     ''' </summary>
+    ''' <summary>
+    ''' The user's pick goes to the bound property at once, before the screen's handlers read it.
+    ''' </summary>
+    Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
+        Dim b As Binding = DataBindings("SelectedValue")
+        If Focused AndAlso Not _readOnly AndAlso b IsNot Nothing AndAlso b.IsBinding AndAlso b.DataSourceUpdateMode <> DataSourceUpdateMode.Never Then b.WriteValue()
+        MyBase.OnSelectedIndexChanged(e)
+    End Sub
+
     Private Sub ShowList()
         Dim list As Object = If(_readOnly, _myList, _myActiveList)
         If list Is MyBase.DataSource Then Return
