@@ -149,15 +149,15 @@ Public Class BFEquipmentView
         ' While _bBindData is False, the selection handlers ignore the transient changes caused by
         ' rewiring.
         _bBindData = False
+        bsbfSupply.DataSource = Nothing
         bsBreastPump.DataSource = Nothing
         bsPregnancy.DataSource = Nothing
         bsPregnancy.DataMember = "cPregnancyList"
         bsPregnancy.DataSource = bsParticipant
         bsBreastPump.DataMember = "cBreastPumpList"
         bsBreastPump.DataSource = bsPregnancy
-        ' The source goes before the member: Mono checks the member against the designer's type.
-        bsbfSupply.DataSource = bsBreastPump
         bsbfSupply.DataMember = "cBFSupplyList"
+        bsbfSupply.DataSource = bsBreastPump
         ' Runs after the chain is rebuilt, so CurrentBreastPump resolves to the bound pump.
         BindBfSupplyCategory()
         Me.baseNavigatorUserControl.DisplayMember = "EffectiveDtString"
@@ -863,8 +863,9 @@ Public Class BFEquipmentView
             ' The pump goes to cBreastPumpDeletedList rather than simply being dropped from the
             ' pregnancy.
             CurrentPregnancy.cBreastPumpDeletedList.Add(tBreastPump)
-            CurrentPregnancy.cBreastPumpList.Remove(tBreastPump)
+            ' Through the source first: Mono's BindingSource reports no removal of an item already gone.
             bsBreastPump.Remove(tBreastPump)
+            CurrentPregnancy.cBreastPumpList.Remove(tBreastPump)
             bsBreastPump.CurrencyManager.Refresh()
             bsbfSupply.CurrencyManager.Refresh()
             If bsBreastPump.List.Count > 0 Then

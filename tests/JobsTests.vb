@@ -5,6 +5,7 @@ Imports TALMEBEX.Infrastructure.Interface
 Imports TALMEBEX.Infrastructure.Control
 Imports TALMEBEX.ClinicServicesDataModule.Interface.BusinessEntities
 Imports TALMEBEX.Services.SystemAdministration.BusinessObjects
+Imports TALMEBEX.Services.Interface
 Imports Xunit
 
 ''' <summary>
@@ -237,7 +238,7 @@ Public Class JobsTests
             Participant(screen).MostRecentParticipantStatus.WICStatusCd = "T"
             screen.Root.EventTopics("ShowOverAgeAndDeceased").Fire(Me, EventArgs.Empty, screen.Root, PublicationScope.Global)
             Assert.Equal("Terminated", CType(screen.Member("lblWICStatusData"), Label).Text)
-            Dim server As New ClinicServer(screen.DataFile)
+            Dim server As IClinicServicesProxyService = screen.Root.Services.Get(Of IClinicServicesProxyService)()
             Dim family As cBenefitFamily = server.GetBenefitFamily(screen.Family.ID)
             family.CurrentParticipants(0).cPregnancyList(0).cBreastPumpList(0).Contact1 = "Changed elsewhere"
             server.SaveBenefitFamily(family)
