@@ -91,6 +91,7 @@ Public Class JobsTests
             screen.Pick("cboSerInvReason", reasons.Items.Cast(Of Object)().ToList().FindIndex(Function(c) c.AssignedCd = "LOST"))
             Assert.True(screen.Find(Of Label)("lblDate").Text.StartsWith("*"))
             CType(screen.Find(Of WICDateTimePicker)("dtDate"), DateTimePicker).Value = New Date(2026, 11, 30)
+            screen.Find(Of TextBox)("txtComment").Focus()
             screen.Find(Of TextBox)("txtComment").Text = "Lost on the bus"
             screen.View.SetFocus()
             Save(screen)

@@ -44,8 +44,8 @@ Namespace TALMEBEX.ClinicServicesDataModule
         End Sub
 
         Public Sub SaveBenefitFamily() Implements IClinicServicesDataModuleService.SaveBenefitFamily
-            Walk(_family, True)
             _proxy.SaveBenefitFamily(_family)
+            Walk(_family, True)
         End Sub
 
         ''' <summary>
