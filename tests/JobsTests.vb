@@ -1,6 +1,8 @@
 Imports System.IO
 Imports Microsoft.Practices.CompositeUI.EventBroker
-Imports TALMEBEX.Backend
+Imports Microsoft.Practices.CompositeUI
+Imports TALMEBEX.Shell
+Imports TALMEBEX.ClinicServicesDataModule.Interface.Services
 Imports TALMEBEX.Infrastructure.Interface
 Imports TALMEBEX.Infrastructure.Control
 Imports TALMEBEX.ClinicServicesDataModule.Interface.BusinessEntities
@@ -33,7 +35,7 @@ Public Class JobsTests
     End Function
 
     Private Shared Sub Save(ByVal screen As ScreenFixture)
-        screen.Click("btnSave")
+        ScreenFixture.Press(screen.Shell.btnSave)
     End Sub
 
     <Fact>
@@ -199,21 +201,22 @@ Public Class JobsTests
             screen.View.SetFocus()
             Save(screen)
             Assert.Equal(pumpId, screen.View.CurrentBreastPump.ID)
-            Using restarted As New ScreenFixture
-                File.Copy(screen.DataFile, restarted.DataFile, True)
-            End Using
-            Dim server As New ClinicServer(screen.DataFile)
-            Dim family As cBenefitFamily = server.GetBenefitFamily(server.GetBenefitFamilyIds()(0))
+            Dim restarted As WorkItem = ShellApplication.CreateWorkItem(screen.DataFile)
+            Dim family As cBenefitFamily = restarted.Services.Get(Of IClinicServicesDataModuleService)().BenefitFamily
             Assert.Equal("Aunt Marta 555-0100", family.CurrentParticipants(0).cPregnancyList(1).cBreastPumpList(0).Contact3)
         End Using
     End Sub
 
     <Fact>
-    Public Sub ClosesOnlyWhenTheFamilySaves()
+    Public Sub ClosesWithoutSavingAgainWhenNothingChanged()
         Using screen As New ScreenFixture
+            Save(screen)
+            Dim marked As New Date(2000, 1, 1, 0, 0, 0, DateTimeKind.Utc)
+            File.SetLastWriteTimeUtc(screen.DataFile, marked)
             Dim args As New EventArgs(Of Boolean)(False)
             screen.Root.EventTopics("Close").Fire(Me, args, screen.Root, PublicationScope.Global)
             Assert.True(args.Data)
+            Assert.Equal(marked, File.GetLastWriteTimeUtc(screen.DataFile))   ' nothing to save: not written
             Assert.True(screen.View.IsDisposed)
         End Using
     End Sub
@@ -251,7 +254,6 @@ Public Class JobsTests
     <Fact>
     Public Sub AccessFollowsRightsAndTheParticipant()
         Using screen As New ScreenFixture
-            Dim nav As NavigatorUserControl = screen.Find(Of NavigatorUserControl)("baseNavigatorBreastPump")
             ToCurrentPregnancy(screen)
             Assert.True(CBool(screen.Member("_canAdd")) AndAlso CBool(screen.Member("_canEdit")) AndAlso CBool(screen.Member("_canDelete")))
             screen.Click("bngPrimary", ">")

@@ -61,8 +61,13 @@ Public Class ScreenFixture
 
     ''' <summary>Clicks the button of that text in the named navigator (or a plain button of that name).</summary>
     Public Sub Click(ByVal name As String, Optional ByVal buttonText As String = Nothing)
-        Dim target As Control = If(name = "btnSave", Shell.btnSave, Find(Of Control)(name))
+        Dim target As Control = Find(Of Control)(name)
         If buttonText IsNot Nothing Then target = FindByText(target, buttonText)
+        Press(CType(target, Button))
+    End Sub
+
+    ''' <summary>Presses a button as the user does.</summary>
+    Public Shared Sub Press(ByVal target As Button)
         GetType(Button).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, New Object() {EventArgs.Empty})
         Application.DoEvents()
     End Sub

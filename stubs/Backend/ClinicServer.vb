@@ -45,7 +45,6 @@ Public Class ClinicServer
     Public Sub New(ByVal dataFile As String)
         _dataFile = dataFile
         Data = JsonConvert.DeserializeObject(Of ClinicData)(File.ReadAllText(dataFile), _settings)
-        Walk(Data.Families, Sub(e) e.SetClean())
     End Sub
 
     Public ReadOnly Property Data As ClinicData
@@ -98,9 +97,7 @@ Public Class ClinicServer
 
 #Region " IClinicServicesProxyService "
     Public Function GetBenefitFamily(ByVal familyId As Guid) As cBenefitFamily Implements IClinicServicesProxyService.GetBenefitFamily
-        Dim family As cBenefitFamily = Copy(Data.Families.FirstOrDefault(Function(f) f.ID = familyId))
-        Walk(family, Sub(e) e.SetClean())
-        Return family
+        Return Copy(Data.Families.FirstOrDefault(Function(f) f.ID = familyId))
     End Function
 
     ''' <summary>
@@ -118,7 +115,6 @@ Public Class ClinicServer
                          Next
                      End Sub)
         Dim stored As cBenefitFamily = Copy(family)
-        Walk(stored, Sub(e) e.SetClean())
         Dim index As Integer = Data.Families.FindIndex(Function(f) f.ID = family.ID)
         If index < 0 Then Data.Families.Add(stored) Else Data.Families(index) = stored
         Save()
@@ -181,12 +177,6 @@ Public Class ClinicServer
     Public Function GetStfpID() As Guid Implements ILoginService.GetStfpID
         Return Data.StaffId
     End Function
-
-    Public ReadOnly Property ClinicId As Guid Implements ILoginService.ClinicId
-        Get
-            Return Data.ClinicId
-        End Get
-    End Property
 
     Public Function GetUnitAccess(ByVal unitName As String, ByVal asOf As Date) As IUnitAccess Implements ILoginService.GetUnitAccess
         Return Data.Rights.FirstOrDefault(Function(r) r.UnitName.EqualsMe(unitName))

@@ -8,14 +8,11 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
 
     Public Enum PublicationScope
         [Global]
-        WorkItem
-        Descendants
     End Enum
 
     Public Enum ThreadOption
         Publisher
         UserInterface
-        Background
     End Enum
 
     ''' <summary>
@@ -110,7 +107,7 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
                     Dim baseMethod As MethodInfo = method.GetBaseDefinition()
                     For Each subscription As EventSubscriptionAttribute In method.GetCustomAttributes(GetType(EventSubscriptionAttribute), False)
                         If registered.Add(Tuple.Create(subscription.Topic, baseMethod.Module, baseMethod.MetadataToken)) Then
-                            Me(subscription.Topic).AddSubscriber(New Subscriber(target, method, subscription.Thread, workItem))
+                            Me(subscription.Topic).AddSubscriber(New Subscriber(target, method, subscription.Thread))
                         End If
                     Next
                 Next
@@ -149,12 +146,11 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
         End Sub
 
         ''' <summary>
-        ''' Calls the subscribers in the scope: all for Global, else those registered in workItem. An exception that a
-        ''' subscriber throws reaches the firer.
+        ''' Calls every subscriber (Global scope). An exception that a subscriber throws reaches the firer.
         ''' </summary>
         Public Sub Fire(ByVal sender As Object, ByVal e As EventArgs, ByVal workItem As WorkItem, ByVal scope As PublicationScope)
             For Each subscriber As Subscriber In _subscribers.ToArray()
-                If scope = PublicationScope.Global OrElse subscriber.WorkItem Is workItem Then subscriber.Invoke(sender, e)
+                subscriber.Invoke(sender, e)
             Next
         End Sub
     End Class
@@ -167,28 +163,18 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
         Private ReadOnly _target As Object
         Private ReadOnly _method As MethodInfo
         Private ReadOnly _thread As ThreadOption
-        Private ReadOnly _workItem As WorkItem
         Private ReadOnly _context As SynchronizationContext = SynchronizationContext.Current
         Private ReadOnly _threadId As Integer = Thread.CurrentThread.ManagedThreadId
 
-        Public Sub New(ByVal target As Object, ByVal method As MethodInfo, ByVal thread As ThreadOption, ByVal workItem As WorkItem)
+        Public Sub New(ByVal target As Object, ByVal method As MethodInfo, ByVal thread As ThreadOption)
             _target = target
             _method = method
             _thread = thread
-            _workItem = workItem
         End Sub
-
-        Public ReadOnly Property WorkItem() As WorkItem
-            Get
-                Return _workItem
-            End Get
-        End Property
 
         Public Sub Invoke(ByVal sender As Object, ByVal e As EventArgs)
             Dim invokeMethod As Action = Sub() Invoker.Run(Sub() _method.Invoke(_target, New Object() {sender, e}))
-            If _thread = ThreadOption.Background Then
-                ThreadPool.QueueUserWorkItem(Sub(state) invokeMethod())
-            ElseIf _thread = ThreadOption.UserInterface AndAlso _context IsNot Nothing AndAlso Thread.CurrentThread.ManagedThreadId <> _threadId Then
+            If _thread = ThreadOption.UserInterface AndAlso _context IsNot Nothing AndAlso Thread.CurrentThread.ManagedThreadId <> _threadId Then
                 Dim failure As ExceptionDispatchInfo = Nothing
                 _context.Send(Sub(state)
                                   Try

@@ -60,7 +60,6 @@ Namespace TALMEBEX.LoginController.Interface.Services
 
     Public Interface ILoginService
         Function GetStfpID() As Guid
-        ReadOnly Property ClinicId() As Guid
         ''' <summary>
         ''' The signed-in staff's rights on a unit as of a date; Nothing when none.
         ''' </summary>
