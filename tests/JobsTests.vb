@@ -46,6 +46,9 @@ Public Class JobsTests
             Assert.False(String.IsNullOrEmpty(screen.Find(Of ComboBox)("cboSerialNumber").Text))
             Assert.False(String.IsNullOrEmpty(screen.Find(Of Label)("lblRental").Text))
             Assert.Equal("Returned", screen.Find(Of ComboBox)("cboSerInvReason").Text)
+            Dim footer As Label = screen.Find(Of Label)("lblmodifiedDate")
+            Assert.Equal("11/25/2024 2:40 PM", footer.Text)
+            Assert.True(screen.Shell.pnlWorkspace.ClientRectangle.Contains(screen.Shell.pnlWorkspace.RectangleToClient(footer.RectangleToScreen(footer.ClientRectangle))))
         End Using
     End Sub
 

@@ -35,7 +35,8 @@ Public Class ShellForm
     End Property
 
     ''' <summary>
-    ''' Places the screen in the workspace; the shell closes with it.
+    ''' Places the screen in the workspace, grown to hold all that the screen lays out (Mono scales
+    ''' it past its designed size); the shell closes with it.
     ''' </summary>
     Public Sub ShowView(ByVal view As Form)
         Text = "Clinic Services - " & view.Text
@@ -43,6 +44,8 @@ Public Class ShellForm
         pnlWorkspace.Controls.Add(view)
         AddHandler view.FormClosed, Sub(sender, e) Close()
         view.Show()
+        Dim extent As Size = view.Controls.Cast(Of Control)().Aggregate(view.ClientSize, Function(s, c) New Size(Math.Max(s.Width, c.Right), Math.Max(s.Height, c.Bottom)))
+        ClientSize += extent - view.ClientSize
     End Sub
 
     <EventSubscription("ShowErrorMessages", Thread:=ThreadOption.UserInterface)> _
