@@ -63,6 +63,9 @@ Public Class JobsTests
             screen.Click("bngPrimary", ">")
             Assert.True(Participant(screen).IsInfant)
             Assert.Null(screen.View.CurrentPregnancy)
+            For Each name As String In New String() {"cboCategory", "cboType", "cboSerialNumber", "cboReason", "cboProof", "cboSerInvReason", "txtContact1", "txtComment", "lblRental", "lblmodifiedDate", "DtReturnDate", "dtDate"}
+                Assert.Equal(String.Empty, screen.Find(Of Control)(name).Text.Trim())
+            Next
         End Using
     End Sub
 
@@ -114,6 +117,7 @@ Public Class JobsTests
             Dim issuedId As Guid = pump.SIIHIssued_ID.Value
             screen.Pick("cboCategory", 0)
             Assert.Equal(Guid.Empty, pump.ItemId)
+            Assert.Equal(String.Empty, screen.Find(Of ComboBox)("cboType").Text & screen.Find(Of ComboBox)("cboSerialNumber").Text)
             Assert.Null(pump.SerInvHistoryDueDt)
             screen.View.UpdateHistoryBeforeSave()
             Assert.DoesNotContain(Participant(screen).cSerializedInventoryItemHistoryList, Function(h) h.ID = issuedId)

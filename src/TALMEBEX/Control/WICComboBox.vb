@@ -100,6 +100,8 @@ Public Class WICComboBox
             End If
             If b IsNot Nothing AndAlso b.IsBinding Then
                 b.ReadValue()
+            ElseIf b IsNot Nothing Then
+                SelectedIndex = -1      ' bound, but no item to read: .NET shows none, Mono the list's first
             ElseIf value IsNot Nothing AndAlso list IsNot Nothing Then
                 SelectedValue = value
             End If

@@ -109,6 +109,7 @@ Public Class WICDateTimePicker
 
     Private Sub ShowFormat()
         MyBase.CustomFormat = If(_isNull, " ", _format)
+        Invalidate()        ' Mono does not repaint for a new format
     End Sub
 #End Region
 
