@@ -146,21 +146,30 @@ Public Class JobsTests
         Using screen As New ScreenFixture
             ToCurrentPregnancy(screen)
             Dim pump As cBreastPump = screen.View.CurrentBreastPump
-            screen.Click("baseNavigatorBreastPump", "&Edit")
             Dim grid As DataGridView = screen.Find(Of DataGridView)("grdNonSerializedItems")
+            Assert.Equal("Breastfeeding Supplies / Nursing Pads", grid.Rows(0).Cells(0).FormattedValue & " / " & grid.Rows(0).Cells(1).FormattedValue)
+            screen.Click("baseNavigatorBreastPump", "&Edit")
             screen.Click("btnAddRow")
             Assert.Equal(2, pump.cBFSupplyList.Count)
             Assert.Equal(1, grid.CurrentRow.Index)
-            Dim categories As IList = CType(CType(grid.Columns(0), DataGridViewComboBoxColumn).DataSource, IList)
-            Assert.All(categories.Cast(Of Object)().Skip(1), Sub(c) Assert.True(c.BFEquipmentIn AndAlso c.Status = "A"))
+            Assert.Equal(New String() {"", "Breastfeeding Supplies", "Pump Kits"}, screen.PickInCell(grid, 0, "Breastfeeding Supplies"))
+            Assert.Equal(New String() {"Nursing Pads", "Breast Shells", "Milk Storage Bags"}, screen.PickInCell(grid, 1, "Breast Shells"))
+            screen.View.SetFocus()
+            Assert.DoesNotContain(screen.Messages(), Function(m) m.EndsWith("is required."))
             Dim supply As cBFSupply = pump.cBFSupplyList(1)
-            supply.CategoryId = pump.cBFSupplyList(0).CategoryId
-            supply.NSIT_ID = pump.cBFSupplyList(0).NSIT_ID
-            Assert.NotEmpty(screen.Presenter.GetActiveNonSerializedType(supply.CategoryId.Value))
+            Assert.Equal(pump.cBFSupplyList(0).CategoryId, supply.CategoryId)
+            Save(screen)
+            Dim restarted As WorkItem = ShellApplication.CreateWorkItem(screen.DataFile)
+            Dim saved As cBFSupply = restarted.Services.Get(Of IClinicServicesDataModuleService)().BenefitFamily.CurrentParticipants(0).cPregnancyList(1).cBreastPumpList(0).cBFSupplyList(1)
+            Assert.Equal(supply.CategoryId, saved.CategoryId)
+            Assert.Equal(supply.NSIT_ID, saved.NSIT_ID)
+            screen.Click("baseNavigatorBreastPump", "&Edit")
+            grid.CurrentCell = grid.Rows(1).Cells(0)
             ScreenFixture.AnswerNextMessageBox(DialogResult.Yes)
             screen.Click("btnRemoveRow")
             Assert.Equal(1, pump.cBFSupplyList.Count)
-            Assert.Contains(supply, pump.cBFSupplyDeletedList)
+            Save(screen)
+            Assert.DoesNotContain(supply.ID.ToString(), File.ReadAllText(screen.DataFile))
         End Using
     End Sub
 

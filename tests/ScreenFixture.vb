@@ -90,6 +90,21 @@ Public Class ScreenFixture
         Application.DoEvents()
     End Sub
 
+    ''' <summary>
+    ''' Picks the entry of that text in the current row's combo cell of the column as the user does:
+    ''' the cell becomes current, its editor opens and the entry is picked. Returns what the editor offered.
+    ''' </summary>
+    Public Function PickInCell(ByVal grid As DataGridView, ByVal column As Integer, ByVal text As String) As String()
+        grid.CurrentCell = grid.CurrentRow.Cells(column)
+        grid.BeginEdit(True)
+        Dim editor As ComboBox = CType(grid.EditingControl, ComboBox)
+        Dim offered As String() = editor.Items.Cast(Of Object)().Select(Function(i) editor.GetItemText(i)).ToArray()
+        editor.Focus()
+        editor.SelectedIndex = Array.IndexOf(offered, text)
+        Application.DoEvents()
+        Return offered
+    End Function
+
     ''' <summary>Answers the next message box with the given result, as the user would.</summary>
     Public Shared Sub AnswerNextMessageBox(ByVal answer As DialogResult)
         Dim timer As New Timer With {.Interval = 50}

@@ -148,8 +148,9 @@ Public Class ClinicServer
         Return categories
     End Function
 
+    ''' <summary>The same entries on every call, as a client's code-table cache gives them (the grid's category editor finds its entry again by reference).</summary>
     Public Function GetNonSerializedInventoryCategory() As ClientList(Of cNonSerializedInventoryCategoryReadonly) Implements IOperationService.GetNonSerializedInventoryCategory
-        Return Copy(Data.NonSerializedCategories)
+        Return Data.NonSerializedCategories
     End Function
 #End Region
 

@@ -30,7 +30,7 @@ Public Class NavigatorUserControl
     Private _bindingSource As BindingSource
     Private _displayMember As String = String.Empty
     Private _child As NavigatorUserControl
-    Private _watched As INotifyPropertyChanged
+    Private ReadOnly _currentItemReporter As New CurrentItemReporter()
     Private _enableNavigation As Boolean = True
     Private _addUsed As Boolean = True, _editUsed As Boolean = True, _deleteUsed As Boolean = True
     Private _addEnabled As Boolean = True, _editEnabled As Boolean = True, _deleteEnabled As Boolean = True
@@ -215,7 +215,7 @@ Public Class NavigatorUserControl
             text = Convert.ToString(If(prop Is Nothing, current, prop.GetValue(current)))
         End If
         _txtCurrent.Text = text
-        WatchCurrent(TryCast(current, INotifyPropertyChanged))
+        _currentItemReporter.Watch(_bindingSource)
         _lblPosition.Text = If(current Is Nothing, String.Empty, String.Format("{0} of {1}", position + 1, _bindingSource.Count))
         UpdateButtons()
         If _child IsNot Nothing Then _child.ResetCurrent()
@@ -257,21 +257,6 @@ Public Class NavigatorUserControl
     Private Sub EditClick(ByVal sender As Object, ByVal e As EventArgs)
         CurrentlyEditing = True
         RaiseEvent EditItemClick(Me, EventArgs.Empty)
-    End Sub
-
-    ''' <summary>
-    ''' .NET's BindingSource reports a property change of its current item as ItemChanged; Mono's
-    ''' does not, so the navigator reports it.
-    ''' </summary>
-    Private Sub WatchCurrent(ByVal current As INotifyPropertyChanged)
-        If current Is _watched Then Return
-        If _watched IsNot Nothing Then RemoveHandler _watched.PropertyChanged, AddressOf CurrentItemChanged
-        _watched = current
-        If _watched IsNot Nothing Then AddHandler _watched.PropertyChanged, AddressOf CurrentItemChanged
-    End Sub
-
-    Private Sub CurrentItemChanged(ByVal sender As Object, ByVal e As PropertyChangedEventArgs)
-        If _bindingSource IsNot Nothing AndAlso _bindingSource.Position >= 0 AndAlso _bindingSource.Position < _bindingSource.Count Then _bindingSource.ResetCurrentItem()
     End Sub
 
     Private Sub SourceChanged(ByVal sender As Object, ByVal e As EventArgs)

@@ -12,6 +12,7 @@ Public Class WICDataGridView
     Private _addRowButton As Button
     Private _removeRowButton As Button
     Private _rowValid As Boolean = True
+    Private ReadOnly _currentItemReporter As New CurrentItemReporter()
 #End Region
 
 #Region "Properties"
@@ -76,10 +77,34 @@ Public Class WICDataGridView
         MyBase.OnCurrentCellChanged(e)
     End Sub
 
+    ''' <summary>Combo columns get the combo cell that maps values to their display texts.</summary>
+    Protected Overrides Sub OnColumnAdded(ByVal e As DataGridViewColumnEventArgs)
+        If TypeOf e.Column Is DataGridViewComboBoxColumn AndAlso Not TypeOf e.Column.CellTemplate Is ComboBoxCell Then e.Column.CellTemplate = New ComboBoxCell()
+        MyBase.OnColumnAdded(e)
+    End Sub
+
+    ''' <summary>
+    ''' A combo editor starts on the cell's entry, and keeps it when the screen gives the editor
+    ''' another list that holds it (Mono's editor starts on, and keeps, the list's first entry).
+    ''' </summary>
+    Protected Overrides Sub OnEditingControlShowing(ByVal e As DataGridViewEditingControlShowingEventArgs)
+        Dim editor As ComboBox = TryCast(e.Control, ComboBox)
+        Dim value As Object = CurrentCell.Value
+        If editor IsNot Nothing AndAlso value IsNot Nothing AndAlso editor.ValueMember <> String.Empty Then editor.SelectedValue = value
+        MyBase.OnEditingControlShowing(e)
+        If editor Is Nothing OrElse value Is Nothing OrElse editor.ValueMember = String.Empty Then Return
+        Dim picked As Integer = editor.SelectedIndex
+        editor.SelectedValue = value
+        If editor.SelectedIndex < 0 Then editor.SelectedIndex = picked
+    End Sub
+
     Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
         If _source IsNot Nothing Then RemoveHandler _source.ListChanged, AddressOf SourceListChanged
+        If _source IsNot Nothing Then RemoveHandler _source.CurrentChanged, AddressOf SourceCurrentChanged
         _source = TryCast(DataSource, BindingSource)
         If _source IsNot Nothing Then AddHandler _source.ListChanged, AddressOf SourceListChanged
+        If _source IsNot Nothing Then AddHandler _source.CurrentChanged, AddressOf SourceCurrentChanged
+        _currentItemReporter.Watch(_source)
         MyBase.OnDataSourceChanged(e)
     End Sub
 #End Region
@@ -89,6 +114,15 @@ Public Class WICDataGridView
     ''' row as soon as AddNew returns; Mono's BindingSource.AddNew does not move Position itself.
     ''' </summary>
     Private Sub SourceListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
+        ' Mono binds the columns only when DataSource is set, so columns set while the source had no
+        ' item type stay unbound: the source is set again once its items have their properties.
+        Dim properties As PropertyDescriptorCollection = _source.GetItemProperties(Nothing)
+        If e.ListChangedType = ListChangedType.Reset AndAlso Columns.Cast(Of DataGridViewColumn)().Any(Function(c) Not c.IsDataBound AndAlso properties.Find(c.DataPropertyName, False) IsNot Nothing) Then
+            Dim source As BindingSource = _source
+            DataSource = Nothing
+            DataSource = source
+            Return
+        End If
         If e.ListChangedType <> ListChangedType.ItemAdded OrElse e.NewIndex < 0 OrElse e.NewIndex >= RowCount Then Return
         _source.Position = e.NewIndex
         ' Mono's Columns.GetFirstColumn(Visible) finds no column, so the first shown one is sought here.
@@ -96,9 +130,39 @@ Public Class WICDataGridView
         If column IsNot Nothing Then CurrentCell = Rows(e.NewIndex).Cells(column.Index)
     End Sub
 
+    Private Sub SourceCurrentChanged(ByVal sender As Object, ByVal e As EventArgs)
+        _currentItemReporter.Watch(_source)
+    End Sub
+
     Private Sub UpdateButtons()
         If _addRowButton IsNot Nothing Then _addRowButton.Enabled = Not [ReadOnly] AndAlso _rowValid
         If _removeRowButton IsNot Nothing Then _removeRowButton.Enabled = Not [ReadOnly] AndAlso RowCount > 0
     End Sub
+
+    ''' <summary>
+    ''' The combo cell as .NET has it; Mono's shows and stores the picked text. It shows the
+    ''' DisplayMember of the item whose ValueMember is the cell's value, and a pick stores the
+    ''' picked item's ValueMember.
+    ''' </summary>
+    Private Class ComboBoxCell
+        Inherits DataGridViewComboBoxCell
+
+        Protected Overrides Function GetFormattedValue(ByVal value As Object, ByVal rowIndex As Integer, ByRef cellStyle As DataGridViewCellStyle, ByVal valueTypeConverter As TypeConverter, ByVal formattedValueTypeConverter As TypeConverter, ByVal context As DataGridViewDataErrorContexts) As Object
+            Dim list As IList = TryCast(DataSource, IList)
+            If list IsNot Nothing AndAlso value IsNot Nothing AndAlso ValueMember <> String.Empty Then
+                For Each item As Object In list
+                    Dim properties As PropertyDescriptorCollection = TypeDescriptor.GetProperties(item)
+                    If value.Equals(properties(ValueMember).GetValue(item)) Then Return Convert.ToString(properties(DisplayMember).GetValue(item))
+                Next
+            End If
+            Return MyBase.GetFormattedValue(value, rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context)
+        End Function
+
+        Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
+            Dim editor As ComboBox = TryCast(DataGridView.EditingControl, ComboBox)
+            If editor IsNot Nothing AndAlso editor.ValueMember <> String.Empty Then Return editor.SelectedValue
+            Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+        End Function
+    End Class
 
 End Class
