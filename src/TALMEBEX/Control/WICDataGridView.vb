@@ -116,11 +116,13 @@ Public Class WICDataGridView
     Private Sub SourceListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
         ' Mono binds the columns only when DataSource is set, so columns set while the source had no
         ' item type stay unbound: the source is set again once its items have their properties.
-        Dim properties As PropertyDescriptorCollection = _source.GetItemProperties(Nothing)
-        If e.ListChangedType = ListChangedType.Reset AndAlso Columns.Cast(Of DataGridViewColumn)().Any(Function(c) Not c.IsDataBound AndAlso properties.Find(c.DataPropertyName, False) IsNot Nothing) Then
-            Dim source As BindingSource = _source
-            DataSource = Nothing
-            DataSource = source
+        If e.ListChangedType = ListChangedType.Reset Then
+            Dim properties As PropertyDescriptorCollection = _source.GetItemProperties(Nothing)
+            If Columns.Cast(Of DataGridViewColumn)().Any(Function(c) Not c.IsDataBound AndAlso properties.Find(c.DataPropertyName, False) IsNot Nothing) Then
+                Dim source As BindingSource = _source
+                DataSource = Nothing
+                DataSource = source
+            End If
             Return
         End If
         If e.ListChangedType <> ListChangedType.ItemAdded OrElse e.NewIndex < 0 OrElse e.NewIndex >= RowCount Then Return
