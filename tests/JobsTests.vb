@@ -70,6 +70,30 @@ Public Class JobsTests
     End Sub
 
     <Fact>
+    Public Sub MovesToAnotherParticipantAfterASavedEditAndFromTheLastPregnancyRecord()
+        Using screen As New ScreenFixture
+            Dim pump As cBreastPump = screen.View.CurrentBreastPump
+            Dim item As Guid = pump.ItemId
+            screen.Click("baseNavigatorBreastPump", "&Edit")
+            Save(screen)
+            screen.Click("bngPrimary", ">")
+            Assert.True(Participant(screen).IsInfant)
+            Assert.Equal(String.Empty, screen.Find(Of ComboBox)("cboSerialNumber").Text)
+            screen.Click("bngPrimary", "<")
+            Assert.Equal("EP-1002", screen.Find(Of ComboBox)("cboSerialNumber").Text)
+            Assert.Equal(0, screen.Find(Of DataGridView)("grdNonSerializedItems").RowCount)     ' her first pump has no supplies
+            Dim saved As cBreastPump = ShellApplication.CreateWorkItem(screen.DataFile).Services.Get(Of IClinicServicesDataModuleService)() _
+                .BenefitFamily.CurrentParticipants(0).cPregnancyList(0).cBreastPumpList(0)
+            Assert.Equal(item, saved.ItemId)
+            Assert.Equal(pump.RentalCompany, saved.RentalCompany)
+            ToCurrentPregnancy(screen)
+            screen.Click("bngPrimary", ">")
+            Assert.True(Participant(screen).IsInfant)
+            Assert.Equal(String.Empty, screen.Find(Of ComboBox)("cboSerialNumber").Text & screen.Find(Of ComboBox)("cboCategory").Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AddsAPumpWithAnIssuedHistoryOfAnAvailableItem()
         Using screen As New ScreenFixture
             Dim pumps As Integer = 0

@@ -257,6 +257,13 @@ Namespace TALMEBEX.ClinicServicesDataModule
 #End Region
 
 #Region "Navigator"
+        ''' <summary>
+        ''' A move to another participant ends the add or edit; the screen locks its fields on the change.
+        ''' </summary>
+        Private Sub bngPrimary_DoValidation(ByVal sender As Object, ByVal e As System.EventArgs) Handles bngPrimary.DoValidation
+            _enableValidate = False
+        End Sub
+
         Private Sub baseNavigatorUserControl_AddNewItemClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles baseNavigatorUserControl.AddNewItemClick
             OnAddNewItemClick()
         End Sub

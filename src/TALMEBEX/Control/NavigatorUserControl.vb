@@ -68,12 +68,14 @@ Public Class NavigatorUserControl
                 RemoveHandler _bindingSource.ListChanged, AddressOf SourceChanged
                 RemoveHandler _bindingSource.PositionChanged, AddressOf SourceChanged
                 RemoveHandler _bindingSource.CurrentChanged, AddressOf SourceChanged
+                RemoveHandler _bindingSource.CurrencyManager.MetaDataChanged, AddressOf SourceListReplaced
             End If
             _bindingSource = value
             If value IsNot Nothing Then
                 AddHandler value.ListChanged, AddressOf SourceChanged
                 AddHandler value.PositionChanged, AddressOf SourceChanged
                 AddHandler value.CurrentChanged, AddressOf SourceChanged
+                AddHandler value.CurrencyManager.MetaDataChanged, AddressOf SourceListReplaced
             End If
             ResetCurrent()
         End Set
@@ -263,6 +265,16 @@ Public Class NavigatorUserControl
         ' Mono leaves the position past the end after a removal; .NET moves it back into the list.
         If _bindingSource.Count > 0 AndAlso _bindingSource.Position >= _bindingSource.Count Then _bindingSource.Position = _bindingSource.Count - 1
         ResetCurrent()
+    End Sub
+
+    ''' <summary>
+    ''' Mono keeps the old position when a source gets a new list, and tells the sources chained to
+    ''' it before it moves; they then read a current item outside the list. As on .NET, the new
+    ''' list's first item becomes current. The navigator is set before the chain is bound, so it
+    ''' is told first.
+    ''' </summary>
+    Private Sub SourceListReplaced(ByVal sender As Object, ByVal e As EventArgs)
+        If _bindingSource.Count > 0 AndAlso (_bindingSource.Position < 0 OrElse _bindingSource.Position >= _bindingSource.Count) Then _bindingSource.Position = 0
     End Sub
 
     Private Sub UpdateButtons()

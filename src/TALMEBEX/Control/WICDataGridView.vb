@@ -12,6 +12,7 @@ Public Class WICDataGridView
     Private _addRowButton As Button
     Private _removeRowButton As Button
     Private _rowValid As Boolean = True
+    Private _dataMember As String = String.Empty
     Private ReadOnly _currentItemReporter As New CurrentItemReporter()
 #End Region
 
@@ -101,9 +102,11 @@ Public Class WICDataGridView
     Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
         If _source IsNot Nothing Then RemoveHandler _source.ListChanged, AddressOf SourceListChanged
         If _source IsNot Nothing Then RemoveHandler _source.CurrentChanged, AddressOf SourceCurrentChanged
+        If _source IsNot Nothing Then RemoveHandler _source.DataMemberChanged, AddressOf SourceDataMemberChanged
         _source = TryCast(DataSource, BindingSource)
         If _source IsNot Nothing Then AddHandler _source.ListChanged, AddressOf SourceListChanged
         If _source IsNot Nothing Then AddHandler _source.CurrentChanged, AddressOf SourceCurrentChanged
+        If _source IsNot Nothing Then AddHandler _source.DataMemberChanged, AddressOf SourceDataMemberChanged
         _currentItemReporter.Watch(_source)
         MyBase.OnDataSourceChanged(e)
     End Sub
@@ -117,6 +120,11 @@ Public Class WICDataGridView
         ' Mono binds the columns only when DataSource is set, so columns set while the source had no
         ' item type stay unbound: the source is set again once its items have their properties.
         If e.ListChangedType = ListChangedType.Reset Then
+            If _source.DataMember = String.Empty AndAlso _dataMember <> String.Empty AndAlso _
+                ListBindingHelper.GetListItemProperties(_source.DataSource).Find(_dataMember, False) IsNot Nothing Then
+                _source.DataMember = _dataMember
+                Return
+            End If
             Dim properties As PropertyDescriptorCollection = _source.GetItemProperties(Nothing)
             If Columns.Cast(Of DataGridViewColumn)().Any(Function(c) Not c.IsDataBound AndAlso properties.Find(c.DataPropertyName, False) IsNot Nothing) Then
                 Dim source As BindingSource = _source
@@ -130,6 +138,15 @@ Public Class WICDataGridView
         ' Mono's Columns.GetFirstColumn(Visible) finds no column, so the first shown one is sought here.
         Dim column As DataGridViewColumn = Columns.Cast(Of DataGridViewColumn)().Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).FirstOrDefault()
         If column IsNot Nothing Then CurrentCell = Rows(e.NewIndex).Cells(column.Index)
+    End Sub
+
+    ''' <summary>
+    ''' Mono drops the source's DataMember while the source it is chained to holds an empty stand-in
+    ''' list, typed by the member's list type instead of its item type; the grid then lists that
+    ''' source's items. The member is set again (above) once that source's items have it.
+    ''' </summary>
+    Private Sub SourceDataMemberChanged(ByVal sender As Object, ByVal e As EventArgs)
+        If _source.DataMember <> String.Empty Then _dataMember = _source.DataMember
     End Sub
 
     Private Sub SourceCurrentChanged(ByVal sender As Object, ByVal e As EventArgs)
