@@ -42,6 +42,7 @@ Public Class JobsTests
     Public Sub OpensTheFamilyWithPumpRecordAndFooter()
         Using screen As New ScreenFixture
             Assert.Equal("Elena", Participant(screen).FirstName)
+            Assert.True(CType(screen.Member("lblBreastPumpInd"), Label).Visible)     ' EP-1001 is issued to her
             Assert.Equal("Breast Pumps", screen.Find(Of ComboBox)("cboCategory").Text)
             Assert.False(String.IsNullOrEmpty(screen.Find(Of ComboBox)("cboSerialNumber").Text))
             Assert.False(String.IsNullOrEmpty(screen.Find(Of Label)("lblRental").Text))
@@ -288,6 +289,7 @@ Public Class JobsTests
             server.SaveBenefitFamily(family)
             screen.Root.EventTopics("RefreshFamily").Fire(Me, EventArgs.Empty, screen.Root, PublicationScope.Global)
             Assert.Equal("Changed elsewhere", screen.Find(Of TextBox)("txtContact1").Text)
+            Assert.True(CType(screen.Member("lblBreastPumpInd"), Label).Visible)     ' alerts computed for the reloaded family
         End Using
     End Sub
 

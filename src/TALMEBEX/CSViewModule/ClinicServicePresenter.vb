@@ -33,12 +33,17 @@ Namespace TALMEBEX.CSViewModule
 #End Region
 
 #Region " Properties "
+        ''' <summary>
+        ''' The screen is given once its family is loaded and before it fills its header, so the
+        ''' family alerts are computed here.
+        ''' </summary>
         Public Property View() As TView
             Get
                 Return _view
             End Get
             Set(ByVal value As TView)
                 _view = value
+                UpdateFamilyAlerts(FamilyAlertUpdateData.CurrentForSerial)
             End Set
         End Property
 
@@ -73,10 +78,12 @@ Namespace TALMEBEX.CSViewModule
         End Sub
 
         ''' <summary>
-        ''' Reloads the family from the data-module service and rebinds the participants to it.
+        ''' Reloads the family from the data-module service, computes its alerts and rebinds the
+        ''' participants to it.
         ''' </summary>
         Protected Overridable Sub OnRefreshFamily()
             DataModuleService.LoadBenefitFamily(DataModuleService.BenefitFamily.ID)
+            UpdateFamilyAlerts(FamilyAlertUpdateData.CurrentForSerial)
             Dim form As BaseClass_ParticipantHeader_Navigator_Form = TryCast(CObj(_view), BaseClass_ParticipantHeader_Navigator_Form)
             If form IsNot Nothing Then form.BindParticipants()
         End Sub
