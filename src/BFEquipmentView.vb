@@ -321,9 +321,9 @@ Public Class BFEquipmentView
     ''' history values once per pump, for CheckForChangeInBP.
     ''' </summary>
     Private Sub BindValues(ByVal checkval As Boolean) Implements IBFEquipmentView.BindValues
-        Dim SIITDispositionID As Guid = Guid.Empty
         Dim tParticipant As cParticipant = CurrentParticipant
         For Each brstPump As cBreastPump In bsBreastPump.List
+            Dim SIITDispositionID As Guid = Guid.Empty
             Dim tHashtable As New Hashtable
             ' A Nullable(Of Guid) with no value gives "" from ToString. Together with the
             ' Guid.Empty test, this treats both an empty ID and a missing ID as "no disposition",
@@ -842,7 +842,7 @@ Public Class BFEquipmentView
                         dhHashtable.Add("Id", tBreastPump.SIIHDisposition_ID)
                         pDispositionHistory = CurrentParticipant.cSerializedInventoryItemHistoryDeletedList.FindFirstInTheList(dhHashtable)
 
-                        If pDispositionHistory Is Nothing Then CurrentParticipant.cSerializedInventoryItemHistoryDeletedList.Add(x)
+                        If pDispositionHistory Is Nothing AndAlso tBreastPump.SIIHDisposition_ID = x.ID Then CurrentParticipant.cSerializedInventoryItemHistoryDeletedList.Add(x)
                     End If
 
                 End If
@@ -1508,8 +1508,8 @@ Public Class BFEquipmentView
             ' entry is selected instead.
             _curValue = CType(ecif.SelectedItem, cNonSerializedInventoryCategoryReadonly)
             ecif.DataSource = _presenter.GetActiveNonSerializedCategory
-            ' A deleted category is not reselected.
-            If _curValue.Status <> "D" Then
+            ' A deleted category is not reselected, nor is none (a new, empty row).
+            If _curValue IsNot Nothing AndAlso _curValue.Status <> "D" Then
                 ecif.SelectedItem = _curValue
             Else
                 ecif.SelectedIndex = 0

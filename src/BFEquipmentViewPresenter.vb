@@ -394,13 +394,14 @@ Public Class BFEquipmentViewPresenter
 
             lo_serializedcategorylist = GetAllNonSerializedCategory 'All the Serialized Categories even the InActive 
 
-            ' All categories are scanned here. The NSIC_ID filter on return narrows the result
-            ' to the asked category. A type is added once for each matching level.
+            ' All categories are scanned here, but only the asked category's types count, so the
+            ' local agency fallback below still runs when the clinic has levels for other
+            ' categories only. A type is added once for each matching level.
             If Not categoryID = Guid.Empty Then
                 For Each lo_sericategory As cNonSerializedInventoryCategoryReadonly In lo_serializedcategorylist
                     For Each lo_serializedtype As cNonSerializedInventoryTypeReadonly In lo_sericategory.cNonSerializedInventoryTypeReadonlyList
                         For Each lo_nonserializedlLevel As cNonSerializedInventoryLevelReadonly In lo_serializedtype.cNonSerializedInventoryLevelReadonlyList
-                            If (lo_nonserializedlLevel.Cln_ID = ClinicId) Then
+                            If (lo_nonserializedlLevel.Cln_ID = ClinicId) AndAlso lo_serializedtype.NSIC_ID = categoryID Then
                                 lo_NonSerializedTypelist.Add(lo_serializedtype)
                                 b_clinicAdded = True
                             End If

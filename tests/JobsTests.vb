@@ -57,8 +57,12 @@ Public Class JobsTests
     Public Sub MovesBetweenPregnancyRecordsAndParticipants()
         Using screen As New ScreenFixture
             Dim first As cBreastPump = screen.View.CurrentBreastPump
+            Dim pregnancy As cPregnancy = screen.Family.CurrentParticipants(0).cPregnancyList(1)
+            Dim unlinked As New cBreastPump() With {.PRG_ID = pregnancy.ID}      ' a supplies-only record with no history links, as the server holds it
+            pregnancy.cBreastPumpList.Add(unlinked)
             ToCurrentPregnancy(screen)
             Assert.NotSame(first, screen.View.CurrentBreastPump)
+            Assert.Equal(Guid.Empty, unlinked.ItemId)                              ' not the pump before it
             Assert.Equal(1, screen.Find(Of DataGridView)("grdNonSerializedItems").RowCount)
             Assert.Equal(String.Empty, screen.Find(Of ComboBox)("cboSerInvReason").Text)
             screen.Click("bngPrimary", ">")
@@ -152,6 +156,11 @@ Public Class JobsTests
     <Fact>
     Public Sub DeletesAPumpAfterConfirmation()
         Using screen As New ScreenFixture
+            Dim returned As cBreastPump = screen.View.CurrentBreastPump
+            ScreenFixture.AnswerNextMessageBox(DialogResult.Yes)
+            screen.Click("baseNavigatorBreastPump", "&Delete")
+            Assert.Equal(New Guid() {returned.SIIHIssued_ID.Value, returned.SIIHDisposition_ID.Value},
+                         Participant(screen).cSerializedInventoryItemHistoryDeletedList.Select(Function(h) h.ID).ToArray())   ' its own two, no other pump's
             ToCurrentPregnancy(screen)
             Dim pregnancy As cPregnancy = screen.View.CurrentPregnancy
             Dim pump As cBreastPump = screen.View.CurrentBreastPump
@@ -177,7 +186,9 @@ Public Class JobsTests
             screen.Click("btnAddRow")
             Assert.Equal(2, pump.cBFSupplyList.Count)
             Assert.Equal(1, grid.CurrentRow.Index)
-            Assert.Equal(New String() {"", "Breastfeeding Supplies", "Pump Kits"}, screen.PickInCell(grid, 0, "Breastfeeding Supplies"))
+            Assert.Equal(New String() {"", "Breastfeeding Supplies", "Pump Kits"}, screen.PickInCell(grid, 0, "Pump Kits"))
+            Assert.Equal(New String() {"Single Pump Kit", "Double Pump Kit"}, screen.PickInCell(grid, 1, "Single Pump Kit"))  ' the local agency's: the clinic has none of this category
+            screen.PickInCell(grid, 0, "Breastfeeding Supplies")
             Assert.Equal(New String() {"Nursing Pads", "Breast Shells", "Milk Storage Bags"}, screen.PickInCell(grid, 1, "Breast Shells"))
             screen.View.SetFocus()
             Assert.DoesNotContain(screen.Messages(), Function(m) m.EndsWith("is required."))
@@ -195,6 +206,18 @@ Public Class JobsTests
             Assert.Equal(1, pump.cBFSupplyList.Count)
             Save(screen)
             Assert.DoesNotContain(supply.ID.ToString(), File.ReadAllText(screen.DataFile))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditsASupplyRowWhoseCategoryWasMadeInactive()
+        Using screen As New ScreenFixture
+            screen.Family.CurrentParticipants(0).cPregnancyList(1).cBreastPumpList(0).cBFSupplyList(0).NSIT_ID = New Guid("b2000000-0000-4000-8000-000000000008")  ' a Nursing Cover
+            ToCurrentPregnancy(screen)
+            screen.Click("baseNavigatorBreastPump", "&Edit")
+            Dim grid As DataGridView = screen.Find(Of DataGridView)("grdNonSerializedItems")
+            grid.CurrentCell = grid.Rows(0).Cells(0)
+            Assert.True(grid.BeginEdit(True))                                   ' its editor has no entry to start on
         End Using
     End Sub
 
