@@ -1504,7 +1504,7 @@ Public Class BFEquipmentView
 
             Dim ecif As ComboBox = CType(grdNonSerializedItems.EditingControl, ComboBox)
             ' The selection is captured before DataSource is replaced, because replacing it resets
-            ' the selection. A category whose Status is "D" is not kept, and the first active
+            ' the selection. A category whose Status is "D" is not kept, and the blank first
             ' entry is selected instead.
             _curValue = CType(ecif.SelectedItem, cNonSerializedInventoryCategoryReadonly)
             ecif.DataSource = _presenter.GetActiveNonSerializedCategory
