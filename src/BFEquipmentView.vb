@@ -35,7 +35,7 @@ Public Class BFEquipmentView
 
 #End Region
 
-#Region "Initialze"
+#Region "Initialize"
 
     Public Sub New()
 
@@ -321,7 +321,6 @@ Public Class BFEquipmentView
     ''' history values once per pump, for CheckForChangeInBP.
     ''' </summary>
     Private Sub BindValues(ByVal checkval As Boolean) Implements IBFEquipmentView.BindValues
-        Dim tParticipant As cParticipant = CurrentParticipant
         For Each brstPump As cBreastPump In bsBreastPump.List
             Dim SIITDispositionID As Guid = Guid.Empty
             Dim tHashtable As New Hashtable
@@ -456,26 +455,26 @@ Public Class BFEquipmentView
     ''' three rights are False.
     ''' </summary>
     Private Sub SetAccess(ByVal currentItem As cBreastPump)
-        Dim _accessPriv As IUnitAccess
+        Dim accessPriv As IUnitAccess
         If currentItem IsNot Nothing Then
-            _accessPriv = _presenter.GetAccess("ED BF Equipment", currentItem.InsertDt.ToLocalTime)
+            accessPriv = _presenter.GetAccess("ED BF Equipment", currentItem.InsertDt.ToLocalTime)
         Else
-            _accessPriv = _presenter.GetAccess("ED BF Equipment")
+            accessPriv = _presenter.GetAccess("ED BF Equipment")
         End If
-        If _accessPriv IsNot Nothing Then
-            _canAdd = _accessPriv.CanAdd _
+        If accessPriv IsNot Nothing Then
+            _canAdd = accessPriv.CanAdd _
                         AndAlso CurrentParticipant IsNot Nothing _
                         AndAlso Not (CurrentParticipant.IsInfant Or CurrentParticipant.IsChild Or CurrentParticipant.IsNotBreastfeeding) _
                         AndAlso CurrentPregnancy IsNot Nothing
 
-            _canEdit = _accessPriv.CanEdit _
+            _canEdit = accessPriv.CanEdit _
                         AndAlso CurrentParticipant IsNot Nothing _
                         AndAlso Not (CurrentParticipant.IsInfant Or CurrentParticipant.IsChild) _
                         AndAlso CurrentPregnancy IsNot Nothing _
                         AndAlso CurrentPregnancy.cBreastPumpList.Count > 0 _
                         AndAlso CurrentBreastPump IsNot Nothing
 
-            _canDelete = _accessPriv.CanDelete _
+            _canDelete = accessPriv.CanDelete _
                                 AndAlso CurrentParticipant IsNot Nothing _
                                 AndAlso Not (CurrentParticipant.IsInfant Or CurrentParticipant.IsChild Or CurrentParticipant.IsNotBreastfeeding) _
                                 AndAlso CurrentPregnancy IsNot Nothing _
@@ -959,10 +958,8 @@ Public Class BFEquipmentView
                 If item.SIIHistoryValues("TransactionType") IsNot Nothing Then
                     aDisposition = CStr(item.SIIHistoryValues("TransactionType"))
                 End If
-                Dim notNull As Boolean = True
-                ' notNull is always True, so this branch runs when the snapshot holds no code. A
-                ' change is then any disposition that now exists.
-                If notNull = (aDisposition Is Nothing) Then
+                ' When the snapshot holds no code, a change is any disposition that now exists.
+                If aDisposition Is Nothing Then
                     If Not item.DispositionTransactionTypeCd Is Nothing Then
                         changeInData = True
                     End If
@@ -987,7 +984,6 @@ Public Class BFEquipmentView
     ''' </summary>
     Public Sub UpdateHistoryBeforeSave() Implements IBFEquipmentView.UpdateHistoryBeforeSave
         If _presenter.Data IsNot Nothing Then
-            Dim tptcipantId As Guid = CurrentParticipant.ID
             For Each tParticipant As cParticipant In _presenter.Data.CurrentParticipants
                 For Each tPreg As cPregnancy In tParticipant.cPregnancyList
                     For Each bPump As cBreastPump In tPreg.cBreastPumpList
@@ -1112,7 +1108,7 @@ Public Class BFEquipmentView
     ''' disabled.
     ''' </summary>
     Private Sub btnSignature_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSignature.Click
-        Dim sigresp As New SignatureResponse
+        Dim sigresp As SignatureResponse
         Dim langCd As String
         If String.IsNullOrEmpty(_presenter.Data.OutputLanguageCd) Then
             langCd = "ENGL"
@@ -1173,8 +1169,7 @@ Public Class BFEquipmentView
         Get
             ' Parts are joined with single spaces, so empty parts leave extra spaces. For example,
             ' "First", "", "Last", "" gives "First  Last ".
-            Dim ParticipantName As String = CurrentParticipant.FirstName & " " & CurrentParticipant.MiddleName & " " & CurrentParticipant.LastName & " " & CurrentParticipant.LastNameSuffix
-            Return ParticipantName
+            Return CurrentParticipant.FirstName & " " & CurrentParticipant.MiddleName & " " & CurrentParticipant.LastName & " " & CurrentParticipant.LastNameSuffix
         End Get
     End Property
 
@@ -1235,7 +1230,7 @@ Public Class BFEquipmentView
     ''' does not clear the pump's fields. Index 0 means no serialized category. In that case every
     ''' serialized field is locked and the values behind it are cleared.
     ''' </summary>
-    Private Sub cboCategory_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboCategory.SelectionChangeCommitted
+    Private Sub cboCategory_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboCategory.SelectionChangeCommitted
         If _bBindData AndAlso _enableValidate Then
 
             If cboCategory.SelectedIndex > 0 AndAlso Not cboCategory.ReadOnly Then
@@ -1302,7 +1297,7 @@ Public Class BFEquipmentView
         End If
     End Sub
 
-    Private Sub cboType_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboType.SelectionChangeCommitted
+    Private Sub cboType_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboType.SelectionChangeCommitted
         TypeChanged()
     End Sub
 
@@ -1324,7 +1319,7 @@ Public Class BFEquipmentView
             tHashtable.Add("SIT_ID", cboType.SelectedValue)
             tHashtable.Add("Cln_ID", _presenter.ClinicId)
 
-            allList.AddRange(_presenter.GetSerInvoiceItemForType.FindIntheList(tHashtable))
+            allList.AddRange(_presenter.GetSerInventoryItemForType.FindIntheList(tHashtable))
             allList.Insert(0, InvItem)
             For Each item As cSerializedInventoryItemReadOnly In allList
                 ' Sorting by RecordedDt descending puts the latest history at index 0.
@@ -1502,24 +1497,24 @@ Public Class BFEquipmentView
         If TypeOf grdNonSerializedItems.EditingControl Is ComboBox AndAlso _
             grdNonSerializedItems.CurrentCell.ColumnIndex = cboCategoryColumn.Index Then
 
-            Dim ecif As ComboBox = CType(grdNonSerializedItems.EditingControl, ComboBox)
+            Dim categoryEditor As ComboBox = CType(grdNonSerializedItems.EditingControl, ComboBox)
             ' The selection is captured before DataSource is replaced, because replacing it resets
             ' the selection. A category whose Status is "D" is not kept, and the blank first
             ' entry is selected instead.
-            _curValue = CType(ecif.SelectedItem, cNonSerializedInventoryCategoryReadonly)
-            ecif.DataSource = _presenter.GetActiveNonSerializedCategory
+            _curValue = CType(categoryEditor.SelectedItem, cNonSerializedInventoryCategoryReadonly)
+            categoryEditor.DataSource = _presenter.GetActiveNonSerializedCategory
             ' A deleted category is not reselected, nor is none (a new, empty row).
             If _curValue IsNot Nothing AndAlso _curValue.Status <> "D" Then
-                ecif.SelectedItem = _curValue
+                categoryEditor.SelectedItem = _curValue
             Else
-                ecif.SelectedIndex = 0
+                categoryEditor.SelectedIndex = 0
             End If
         End If
 
         If TypeOf grdNonSerializedItems.EditingControl Is ComboBox AndAlso _
             grdNonSerializedItems.CurrentCell.ColumnIndex = CboItem.Index Then
 
-            Dim eci As ComboBox
+            Dim itemEditor As ComboBox
             Dim rowIndex As Integer
             Dim rowCategory As Guid
 
@@ -1528,13 +1523,13 @@ Public Class BFEquipmentView
             ' back, the column's full type list stays.
             rowCategory = CType(grdNonSerializedItems.Rows(rowIndex).Cells(cboCategoryColumn.Name).Value, Guid)
 
-            Dim eni As ClientList(Of cNonSerializedInventoryTypeReadonly) = _presenter.GetActiveNonSerializedType(rowCategory)
+            Dim categoryTypes As ClientList(Of cNonSerializedInventoryTypeReadonly) = _presenter.GetActiveNonSerializedType(rowCategory)
 
-            eci = CType(grdNonSerializedItems.EditingControl, ComboBox)
-            eci.DisplayMember = "Description"
-            eci.ValueMember = "ID"
-            If Not eni Is Nothing Then
-                eci.DataSource = eni
+            itemEditor = CType(grdNonSerializedItems.EditingControl, ComboBox)
+            itemEditor.DisplayMember = "Description"
+            itemEditor.ValueMember = "ID"
+            If Not categoryTypes Is Nothing Then
+                itemEditor.DataSource = categoryTypes
             End If
 
         End If
@@ -1553,24 +1548,24 @@ Public Class BFEquipmentView
 
     Private Sub grdNonSerializedItems_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdNonSerializedItems.CellEndEdit
 
-        ' Worked example: the row's category goes from {A} to {B}, so badd is True and NSIT_ID is
-        ' cleared. An item from the old category is not kept. If either category is Nothing, the
-        ' Nullable comparison yields Nothing and nothing is cleared.
+        ' Worked example: the row's category goes from {A} to {B}, so categoryChanged is True and
+        ' NSIT_ID is cleared. An item from the old category is not kept. If either category is
+        ' Nothing, the Nullable comparison yields Nothing and nothing is cleared.
         If e.ColumnIndex = cboCategoryColumn.Index Then
 
-            Dim badd As Nullable(Of Boolean) = Nothing
+            Dim categoryChanged As Nullable(Of Boolean) = Nothing
 
             If (_curCategory Is Nothing OrElse CurrentBfSupply Is Nothing) Then
 
-                badd = False
+                categoryChanged = False
 
             Else
-                badd = _curCategory = CurrentBfSupply.CategoryId
-                badd = If(badd Is Nothing, badd, Not badd)
+                categoryChanged = _curCategory = CurrentBfSupply.CategoryId
+                categoryChanged = If(categoryChanged Is Nothing, categoryChanged, Not categoryChanged)
 
             End If
 
-            If badd Then
+            If categoryChanged Then
                 CurrentBfSupply.NSIT_ID = Nothing
             End If
 
@@ -1669,8 +1664,8 @@ Public Class BFEquipmentView
 
     Private Sub BFEquipmentView_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 
-        Dim baseNavigatortempSize As System.Drawing.Size = Me.Size                   'Capture Currentform width
-        Dim bNavWidth As Integer = baseNavigatortempSize.Width
+        Dim formSize As System.Drawing.Size = Me.Size                   'Capture Currentform width
+        Dim bNavWidth As Integer = formSize.Width
         Dim baseNavtempSize As System.Drawing.Size = Me.baseNavigatorBreastPump.Size        'Creating Navigator Size object
         baseNavtempSize.Width = bNavWidth
         ' The navigator follows the form width, for example 950 when the form is 950 wide, but

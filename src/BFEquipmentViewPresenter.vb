@@ -234,8 +234,8 @@ Public Class BFEquipmentViewPresenter
     ''' </summary>
     Public ReadOnly Property GetAllSerInventoryType() As ClientList(Of cSerializedInventoryTypeReadOnly)
         Get
-            'to get all the inventory types of the clalled BF Equip
-            Dim lo_serializedcategorylist As New ClientList(Of cSerializedInventoryCategoryReadOnly)
+            'to get all the inventory types of the called BF Equip
+            Dim lo_serializedcategorylist As ClientList(Of cSerializedInventoryCategoryReadOnly)
             Dim lo_serializedtypelist As New ClientList(Of cSerializedInventoryTypeReadOnly)
 
             lo_serializedcategorylist = GetAllSerializedCategory 'All the Serialized Categories even the InActive 
@@ -257,8 +257,8 @@ Public Class BFEquipmentViewPresenter
     ''' </summary>
     Public ReadOnly Property GetActiveSerInventoryType() As ClientList(Of cSerializedInventoryTypeReadOnly)
         Get
-            'to get all the inventory types of the clalled BF Equip
-            Dim lo_serializedcategorylist As New ClientList(Of cSerializedInventoryCategoryReadOnly)
+            'to get all the inventory types of the called BF Equip
+            Dim lo_serializedcategorylist As ClientList(Of cSerializedInventoryCategoryReadOnly)
             Dim lo_serializedtypelist As New ClientList(Of cSerializedInventoryTypeReadOnly)
 
             lo_serializedcategorylist = GetActiveSerializedCategory
@@ -305,12 +305,11 @@ Public Class BFEquipmentViewPresenter
     ''' Uses False as the third service argument, unlike the other category reads. Only types
     ''' with Status "A" are kept. The result is not sorted.
     ''' </summary>
-    Public ReadOnly Property GetSerInvoiceItemForType() As ClientList(Of cSerializedInventoryItemReadOnly)
+    Public ReadOnly Property GetSerInventoryItemForType() As ClientList(Of cSerializedInventoryItemReadOnly)
         Get
-            Dim lo_serializedcategorylist As New ClientList(Of cSerializedInventoryCategoryReadOnly)
+            Dim lo_serializedcategorylist As ClientList(Of cSerializedInventoryCategoryReadOnly)
             Dim lo_serializedtypelist As New ClientList(Of cSerializedInventoryTypeReadOnly)
-            Dim lo_nonserializeditemlist As New ClientList(Of cSerializedInventoryItemReadOnly)
-            Dim lo_FilteredSerialItemlist As New ClientList(Of cSerializedInventoryItemReadOnly)
+            Dim lo_serializeditemlist As New ClientList(Of cSerializedInventoryItemReadOnly)
 
             lo_serializedcategorylist = _operationservice.GetSerializedInventoryCategory(True, True, False)
             For Each lo_sericategory As cSerializedInventoryCategoryReadOnly In lo_serializedcategorylist
@@ -323,22 +322,18 @@ Public Class BFEquipmentViewPresenter
             Next
             For Each lo_serializedtype As cSerializedInventoryTypeReadOnly In lo_serializedtypelist
                 For Each lo_serializeditem As cSerializedInventoryItemReadOnly In lo_serializedtype.cSerializedInventoryItemReadOnlyList
-                    lo_nonserializeditemlist.Add(lo_serializeditem)
+                    lo_serializeditemlist.Add(lo_serializeditem)
                 Next
             Next
 
-            For Each fser As cSerializedInventoryItemReadOnly In lo_nonserializeditemlist
-                lo_FilteredSerialItemlist.Add(fser)
-            Next
-
-            Return lo_nonserializeditemlist
+            Return lo_serializeditemlist
         End Get
     End Property
 
     Public ReadOnly Property GetAllNonSerializedCategory() As ClientList(Of cNonSerializedInventoryCategoryReadonly)
         Get
             Dim lo_nonSerializedCategoryRO As New cNonSerializedInventoryCategoryReadonly
-            Dim lo_NonSerializedCategoryList As New List(Of cNonSerializedInventoryCategoryReadonly)
+            Dim lo_NonSerializedCategoryList As List(Of cNonSerializedInventoryCategoryReadonly)
             Dim lh_filterList As New Hashtable
             lh_filterList.Add("BFEquipmentIn", True)
             lo_NonSerializedCategoryList = _operationservice.GetNonSerializedInventoryCategory.FindIntheList(lh_filterList)
@@ -356,7 +351,7 @@ Public Class BFEquipmentViewPresenter
     Public ReadOnly Property GetActiveNonSerializedCategory() As ClientList(Of cNonSerializedInventoryCategoryReadonly)
         Get
             Dim lo_nonSerializedCategoryRO As New cNonSerializedInventoryCategoryReadonly
-            Dim lo_NonSerializedCategoryList As New List(Of cNonSerializedInventoryCategoryReadonly)
+            Dim lo_NonSerializedCategoryList As List(Of cNonSerializedInventoryCategoryReadonly)
             Dim lh_filterList As New Hashtable
             lh_filterList.Add("Status", "A")
             lo_NonSerializedCategoryList = GetAllNonSerializedCategory.FindIntheList(lh_filterList)
@@ -389,20 +384,20 @@ Public Class BFEquipmentViewPresenter
             Dim lh_filterList As New Hashtable
             lh_filterList.Add("NSIC_ID", categoryID)
 
-            Dim lo_serializedcategorylist As ClientList(Of cNonSerializedInventoryCategoryReadonly)
+            Dim lo_nonserializedcategorylist As ClientList(Of cNonSerializedInventoryCategoryReadonly)
             Dim lo_NonSerializedTypelist As New ClientList(Of cNonSerializedInventoryTypeReadonly)
 
-            lo_serializedcategorylist = GetAllNonSerializedCategory 'All the Serialized Categories even the InActive 
+            lo_nonserializedcategorylist = GetAllNonSerializedCategory 'All the Non Serialized Categories even the InActive 
 
             ' All categories are scanned here, but only the asked category's types count, so the
             ' local agency fallback below still runs when the clinic has levels for other
             ' categories only. A type is added once for each matching level.
             If Not categoryID = Guid.Empty Then
-                For Each lo_sericategory As cNonSerializedInventoryCategoryReadonly In lo_serializedcategorylist
-                    For Each lo_serializedtype As cNonSerializedInventoryTypeReadonly In lo_sericategory.cNonSerializedInventoryTypeReadonlyList
-                        For Each lo_nonserializedlLevel As cNonSerializedInventoryLevelReadonly In lo_serializedtype.cNonSerializedInventoryLevelReadonlyList
-                            If (lo_nonserializedlLevel.Cln_ID = ClinicId) AndAlso lo_serializedtype.NSIC_ID = categoryID Then
-                                lo_NonSerializedTypelist.Add(lo_serializedtype)
+                For Each lo_nonsericategory As cNonSerializedInventoryCategoryReadonly In lo_nonserializedcategorylist
+                    For Each lo_nonserializedtype As cNonSerializedInventoryTypeReadonly In lo_nonsericategory.cNonSerializedInventoryTypeReadonlyList
+                        For Each lo_nonserializedLevel As cNonSerializedInventoryLevelReadonly In lo_nonserializedtype.cNonSerializedInventoryLevelReadonlyList
+                            If (lo_nonserializedLevel.Cln_ID = ClinicId) AndAlso lo_nonserializedtype.NSIC_ID = categoryID Then
+                                lo_NonSerializedTypelist.Add(lo_nonserializedtype)
                                 b_clinicAdded = True
                             End If
                         Next
@@ -417,11 +412,11 @@ Public Class BFEquipmentViewPresenter
 
                 If (Not categoryID = Guid.Empty) Then
 
-                    For Each lo_sericategory As cNonSerializedInventoryCategoryReadonly In lo_serializedcategorylist
-                        For Each lo_serializedtype As cNonSerializedInventoryTypeReadonly In lo_sericategory.cNonSerializedInventoryTypeReadonlyList
-                            For Each lo_nonserializedlLevel As cNonSerializedInventoryLevelReadonly In lo_serializedtype.cNonSerializedInventoryLevelReadonlyList
-                                If (lo_nonserializedlLevel.LA_ID = LocalAgencyId) AndAlso (lo_nonserializedlLevel.Cln_ID.Equals(Guid.Empty) OrElse lo_nonserializedlLevel.Cln_ID.Equals(Nothing)) Then
-                                    lo_NonSerializedTypelist.Add(lo_serializedtype)
+                    For Each lo_nonsericategory As cNonSerializedInventoryCategoryReadonly In lo_nonserializedcategorylist
+                        For Each lo_nonserializedtype As cNonSerializedInventoryTypeReadonly In lo_nonsericategory.cNonSerializedInventoryTypeReadonlyList
+                            For Each lo_nonserializedLevel As cNonSerializedInventoryLevelReadonly In lo_nonserializedtype.cNonSerializedInventoryLevelReadonlyList
+                                If (lo_nonserializedLevel.LA_ID = LocalAgencyId) AndAlso (lo_nonserializedLevel.Cln_ID.Equals(Guid.Empty) OrElse lo_nonserializedLevel.Cln_ID.Equals(Nothing)) Then
+                                    lo_NonSerializedTypelist.Add(lo_nonserializedtype)
                                 End If
                             Next
                         Next
@@ -448,14 +443,14 @@ Public Class BFEquipmentViewPresenter
     End Property
     Public ReadOnly Property GetNonSerializedType() As ClientList(Of cNonSerializedInventoryTypeReadonly)
         Get
-            Dim lo_serializedcategorylist As ClientList(Of cNonSerializedInventoryCategoryReadonly)
+            Dim lo_nonserializedcategorylist As ClientList(Of cNonSerializedInventoryCategoryReadonly)
             Dim lo_NonSerializedTypelist As New ClientList(Of cNonSerializedInventoryTypeReadonly)
 
-            lo_serializedcategorylist = GetAllNonSerializedCategory 'All the Serialized Categories even the InActive 
+            lo_nonserializedcategorylist = GetAllNonSerializedCategory 'All the Non Serialized Categories even the InActive 
 
-            For Each lo_sericategory As cNonSerializedInventoryCategoryReadonly In lo_serializedcategorylist
-                For Each lo_serializedtype As cNonSerializedInventoryTypeReadonly In lo_sericategory.cNonSerializedInventoryTypeReadonlyList
-                    lo_NonSerializedTypelist.Add(lo_serializedtype)
+            For Each lo_nonsericategory As cNonSerializedInventoryCategoryReadonly In lo_nonserializedcategorylist
+                For Each lo_nonserializedtype As cNonSerializedInventoryTypeReadonly In lo_nonsericategory.cNonSerializedInventoryTypeReadonlyList
+                    lo_NonSerializedTypelist.Add(lo_nonserializedtype)
                 Next
             Next
             Return lo_NonSerializedTypelist
@@ -492,9 +487,7 @@ Public Class BFEquipmentViewPresenter
     ''' </summary>
     Public ReadOnly Property CurrentStfpID() As Guid
         Get
-            Dim STFPID As New Guid
-            STFPID = _loginService.GetStfpID()
-            Return STFPID
+            Return _loginService.GetStfpID()
         End Get
     End Property
 
@@ -520,7 +513,7 @@ Public Class BFEquipmentViewPresenter
     ''' </summary>
     Public ReadOnly Property SignatureReasonList() As ClientList(Of cCode)
         Get
-            Dim co_allcodes As New ClientList(Of cCode)
+            Dim co_allcodes As ClientList(Of cCode)
             Dim co_filteredCodes As New ClientList(Of cCode)
             co_allcodes = _codeService.GetCodeList(90, False).cCodeList
             Dim lh_list As New Hashtable
@@ -535,16 +528,16 @@ Public Class BFEquipmentViewPresenter
     ''' </summary>
     Public ReadOnly Property GetAllReason(ByVal codetype As String) As cCodeType
         Get
-            Dim codely As New cCodeType
+            Dim coCodeType As New cCodeType
             Select Case codetype
                 Case "Breast Pump"
-                    codely = _codeService.GetCodeList(37, True, False)
+                    coCodeType = _codeService.GetCodeList(37, True, False)
                 Case "Proof of Id"
-                    codely = _codeService.GetCodeList(110, False, False)
+                    coCodeType = _codeService.GetCodeList(110, False, False)
                 Case "Ser Inv Description"
-                    codely = _codeService.GetCodeList(131, True, False)
+                    coCodeType = _codeService.GetCodeList(131, True, False)
             End Select
-            Return codely
+            Return coCodeType
         End Get
     End Property
 
@@ -553,16 +546,16 @@ Public Class BFEquipmentViewPresenter
     ''' </summary>
     Public ReadOnly Property GetActiveReason(ByVal codetype As String) As cCodeType
         Get
-            Dim codely As New cCodeType
+            Dim coCodeType As New cCodeType
             Select Case codetype
                 Case "Breast Pump"
-                    codely = _codeService.GetCodeList(37, True, True)
+                    coCodeType = _codeService.GetCodeList(37, True, True)
                 Case "Proof of Id"
-                    codely = _codeService.GetCodeList(110, False, True)
+                    coCodeType = _codeService.GetCodeList(110, False, True)
                 Case "Ser Inv Description"
-                    codely = _codeService.GetCodeList(131, True, True)
+                    coCodeType = _codeService.GetCodeList(131, True, True)
             End Select
-            Return codely
+            Return coCodeType
         End Get
     End Property
 
@@ -884,15 +877,11 @@ Public Class BFEquipmentViewPresenter
     End Function
 
     Public Function GetSignaturePadEntity(ByVal typeCode As String, ByVal languageCode As String) As SignaturePadDatasetEntity
-        Dim lo_SigPadText As SignaturePadDatasetEntity = New SignaturePadDatasetEntity
-        lo_SigPadText = _systemAdminClinicService.GetSignaturePadTextByCode(typeCode, languageCode)
-        Return lo_SigPadText
+        Return _systemAdminClinicService.GetSignaturePadTextByCode(typeCode, languageCode)
     End Function
 
     Public Function GetSignatureFromPad(ByVal request As SignatureRequest) As SignatureResponse
-        Dim response As SignatureResponse = New SignatureResponse
-        response = _signatureService.GetSignature(request)
-        Return response
+        Return _signatureService.GetSignature(request)
     End Function
 
     ''' <summary>
@@ -946,7 +935,7 @@ Public Class BFEquipmentViewPresenter
     Private Function AssignedCode(ByVal longDescription As String) As String
         AssignedCode = String.Empty
         If Not String.IsNullOrEmpty(longDescription) Then
-            Dim co_allcodes As New ClientList(Of cCode)
+            Dim co_allcodes As ClientList(Of cCode)
             Dim co_customcode As New cCode
             co_allcodes = _codeService.GetCodeList(90, False).cCodeList
             Dim lh_list As New Hashtable
@@ -963,9 +952,8 @@ Public Class BFEquipmentViewPresenter
     ''' </summary>
     Public Sub ClearMessages()
         _strErrormsg = New StringBuilder
-        Dim errormesages As New ClientList(Of cErrorMessage)
-        errormesages.Clear()
-        DisplayErrorMessages(errormesages)
+        Dim errormessages As New ClientList(Of cErrorMessage)
+        DisplayErrorMessages(errormessages)
 
     End Sub
 
