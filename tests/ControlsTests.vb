@@ -52,7 +52,7 @@ Public Class ControlsTests
             Assert.Equal(2, cbo.Items.Count)
             Assert.Equal("Z", rec.Cd)                      ' the swap does not write the record
             cbo.Focus()
-            cbo.SelectedValue = "B"                        ' the user's pick, written on leaving
+            cbo.SelectedValue = "B"                        ' the user's pick, written at once (focused)
             txt.Focus()
             Assert.Equal("B", rec.Cd)
             cbo.ReadOnly = True

@@ -78,7 +78,7 @@ Public Class JobsTests
     Public Sub MovesToAnotherParticipantAfterASavedEditAndFromTheLastPregnancyRecord()
         Using screen As New ScreenFixture
             Dim pump As cBreastPump = screen.View.CurrentBreastPump
-            Dim item As Guid = pump.ItemId
+            Dim itemId As Guid = pump.ItemId
             screen.Click("baseNavigatorBreastPump", "&Edit")
             Save(screen)
             screen.Click("bngPrimary", ">")
@@ -89,7 +89,7 @@ Public Class JobsTests
             Assert.Equal(0, screen.Find(Of DataGridView)("grdNonSerializedItems").RowCount)     ' her first pump has no supplies
             Dim saved As cBreastPump = ShellApplication.CreateWorkItem(screen.DataFile).Services.Get(Of IClinicServicesDataModuleService)() _
                 .BenefitFamily.CurrentParticipants(0).cPregnancyList(0).cBreastPumpList(0)
-            Assert.Equal(item, saved.ItemId)
+            Assert.Equal(itemId, saved.ItemId)
             Assert.Equal(pump.RentalCompany, saved.RentalCompany)
             ToCurrentPregnancy(screen)
             screen.Click("bngPrimary", ">")
@@ -101,9 +101,8 @@ Public Class JobsTests
     <Fact>
     Public Sub AddsAPumpWithAnIssuedHistoryOfAnAvailableItem()
         Using screen As New ScreenFixture
-            Dim pumps As Integer = 0
             ToCurrentPregnancy(screen)
-            pumps = screen.View.CurrentPregnancy.cBreastPumpList.Count
+            Dim pumps As Integer = screen.View.CurrentPregnancy.cBreastPumpList.Count
             Dim pump As cBreastPump = AddPump(screen)
             Assert.Equal(pumps + 1, screen.View.CurrentPregnancy.cBreastPumpList.Count)
             Assert.True(pump.isNew)
@@ -240,10 +239,10 @@ Public Class JobsTests
     Public Sub CapturesASignatureForANewPump()
         Using screen As New ScreenFixture
             Dim pump As cBreastPump = AddPump(screen)
-            Dim images As Integer = screen.Family.cSignatureImageList.Count
+            Dim imageCount As Integer = screen.Family.cSignatureImageList.Count
             screen.Click("btnSignature")
             Dim image As cSignatureImage = screen.Family.cSignatureImageList.Last()
-            Assert.Equal(images + 1, screen.Family.cSignatureImageList.Count)
+            Assert.Equal(imageCount + 1, screen.Family.cSignatureImageList.Count)
             Assert.Equal(image.ID, pump.SI_ID)
             Assert.Equal("Head of Household", image.PersonType)
             Assert.NotEmpty(image.CapturedImage)

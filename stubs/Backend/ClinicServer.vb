@@ -24,8 +24,8 @@ Imports TALMEBEX.SystemParameterController.Interface.Services
 Imports TALMEBEX.SystemAdminCSProxyService.SystemAdminProxyService
 
 ''' <summary>
-''' The server: holds the data file's contents and answers every service the screen asks for. Every answer is a fresh
-''' copy, so callers may change, sort or insert into what they get.
+''' The server: holds the data file's contents and answers every service the screen asks for. Answers are fresh copies
+''' (except the non-serialized catalog and the unit rights), so callers may change, sort or insert into what they get.
 ''' </summary>
 Public Class ClinicServer
     Implements IClinicServicesProxyService, IOperationService, ICodeService, IErrorMessageService, ILoginService,
@@ -107,11 +107,11 @@ Public Class ClinicServer
     Public Sub SaveBenefitFamily(ByVal family As cBenefitFamily) Implements IClinicServicesProxyService.SaveBenefitFamily
         Dim now As DateTimeOffset = DateTimeOffset.Now
         Dim audit As New Dictionary(Of String, Object) From {{"LocalModifiedDt", now}, {"LocalModifiedDate", now.ToString("g")}, {"ModifiedUserName", Data.StaffName}}
-        Walk(family, Sub(e)
-                         If Not (e.isNew OrElse e.isChanged) Then Return
+        Walk(family, Sub(entity)
+                         If Not (entity.isNew OrElse entity.isChanged) Then Return
                          For Each pair As KeyValuePair(Of String, Object) In audit
-                             Dim p As PropertyInfo = e.GetType.GetProperty(pair.Key)
-                             If p IsNot Nothing AndAlso p.CanWrite Then p.SetValue(e, pair.Value)
+                             Dim p As PropertyInfo = entity.GetType.GetProperty(pair.Key)
+                             If p IsNot Nothing AndAlso p.CanWrite Then p.SetValue(entity, pair.Value)
                          Next
                      End Sub)
         Dim stored As cBenefitFamily = Copy(family)

@@ -1,4 +1,4 @@
-' Stand-in for the signature pad device: answers a request with a small image of the signee's name on a signature line
+' Stand-in for the signature pad device: answers a request with a small image of the request's Variable (the participant's name) on a signature line
 ' and with the request's own choices.
 Imports System.Drawing.Imaging
 Imports System.IO

@@ -117,22 +117,20 @@ Namespace Microsoft.Practices.CompositeUI
     End Class
 
     ''' <summary>
-    ''' Objects that a work item built and keeps (its items, its smart parts).
+    ''' Objects that a work item builds (its items, its smart parts).
     ''' </summary>
     Public Class ManagedObjectCollection
         Private ReadOnly _workItem As WorkItem
-        Private ReadOnly _objects As New List(Of Object)
 
         Friend Sub New(ByVal workItem As WorkItem)
             _workItem = workItem
         End Sub
 
         ''' <summary>
-        ''' Builds a new T with the work item's services and topics, keeps it and returns it.
+        ''' Builds a new T with the work item's services and topics and returns it.
         ''' </summary>
         Public Function AddNew(Of T)() As T
             Dim item As T = CType(_workItem.Build(GetType(T)), T)
-            _objects.Add(item)
             Return item
         End Function
     End Class

@@ -84,7 +84,7 @@ Namespace TALMEBEX.CSViewModule
         Protected Overridable Sub OnRefreshFamily()
             DataModuleService.LoadBenefitFamily(DataModuleService.BenefitFamily.ID)
             UpdateFamilyAlerts(FamilyAlertUpdateData.CurrentForSerial)
-            Dim form As BaseClass_ParticipantHeader_Navigator_Form = TryCast(CObj(_view), BaseClass_ParticipantHeader_Navigator_Form)
+            Dim form As BaseClass_ParticipantHeader_Navigator_Form = TryCast(_view, BaseClass_ParticipantHeader_Navigator_Form)
             If form IsNot Nothing Then form.BindParticipants()
         End Sub
 
@@ -122,7 +122,7 @@ Namespace TALMEBEX.CSViewModule
 
         Public Sub OnCloseView()
             PrepareToClose()
-            Dim form As Form = TryCast(CObj(_view), Form)
+            Dim form As Form = TryCast(_view, Form)
             If form IsNot Nothing Then form.Close()
         End Sub
 

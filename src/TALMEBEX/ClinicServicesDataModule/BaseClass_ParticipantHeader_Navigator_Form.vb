@@ -30,7 +30,7 @@ Namespace TALMEBEX.ClinicServicesDataModule
         Private lblHeaderText As Label
 #End Region
 
-#Region " Private properties"
+#Region " Private fields"
         Private _dataModuleService As IClinicServicesDataModuleService
         ''' <summary>
         ''' The participant the header last changed to; Mono raises CurrentChanged twice per change.
@@ -38,7 +38,7 @@ Namespace TALMEBEX.ClinicServicesDataModule
         Private _headerParticipant As cParticipant
 #End Region
 
-#Region " Protected properties"
+#Region " Protected fields"
         ''' <summary>
         ''' The staff member's rights on the current record, set by the derived screen.
         ''' </summary>

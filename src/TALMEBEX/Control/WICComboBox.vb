@@ -67,11 +67,6 @@ Public Class WICComboBox
 #End Region
 
     ''' <summary>
-    ''' Shows the list that fits ReadOnly. The SelectedValue binding does not write while the list
-    ''' changes; afterwards it rereads the bound value (unbound, the former value is selected again).
-    ''' DisplayMember and ValueMember are kept, though a Nothing list clears them.
-    ''' </summary>
-    ''' <summary>
     ''' The user's pick goes to the bound property at once, before the screen's handlers read it.
     ''' </summary>
     Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
@@ -80,6 +75,11 @@ Public Class WICComboBox
         MyBase.OnSelectedIndexChanged(e)
     End Sub
 
+    ''' <summary>
+    ''' Shows the list that fits ReadOnly. The SelectedValue binding does not write while the list
+    ''' changes; afterwards it rereads the bound value (unbound, the former value is selected again).
+    ''' DisplayMember and ValueMember are kept, though a Nothing list clears them.
+    ''' </summary>
     Private Sub ShowList()
         Dim list As Object = If(_readOnly, _myList, _myActiveList)
         If list Is MyBase.DataSource Then Return
