@@ -130,8 +130,7 @@ Namespace Microsoft.Practices.CompositeUI
         ''' Builds a new T with the work item's services and topics and returns it.
         ''' </summary>
         Public Function AddNew(Of T)() As T
-            Dim item As T = CType(_workItem.Build(GetType(T)), T)
-            Return item
+            Return CType(_workItem.Build(GetType(T)), T)
         End Function
     End Class
 

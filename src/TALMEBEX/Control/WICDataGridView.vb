@@ -100,13 +100,17 @@ Public Class WICDataGridView
     End Sub
 
     Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
-        If _source IsNot Nothing Then RemoveHandler _source.ListChanged, AddressOf SourceListChanged
-        If _source IsNot Nothing Then RemoveHandler _source.CurrentChanged, AddressOf SourceCurrentChanged
-        If _source IsNot Nothing Then RemoveHandler _source.DataMemberChanged, AddressOf SourceDataMemberChanged
+        If _source IsNot Nothing Then
+            RemoveHandler _source.ListChanged, AddressOf SourceListChanged
+            RemoveHandler _source.CurrentChanged, AddressOf SourceCurrentChanged
+            RemoveHandler _source.DataMemberChanged, AddressOf SourceDataMemberChanged
+        End If
         _source = TryCast(DataSource, BindingSource)
-        If _source IsNot Nothing Then AddHandler _source.ListChanged, AddressOf SourceListChanged
-        If _source IsNot Nothing Then AddHandler _source.CurrentChanged, AddressOf SourceCurrentChanged
-        If _source IsNot Nothing Then AddHandler _source.DataMemberChanged, AddressOf SourceDataMemberChanged
+        If _source IsNot Nothing Then
+            AddHandler _source.ListChanged, AddressOf SourceListChanged
+            AddHandler _source.CurrentChanged, AddressOf SourceCurrentChanged
+            AddHandler _source.DataMemberChanged, AddressOf SourceDataMemberChanged
+        End If
         _currentItemReporter.Watch(_source)
         MyBase.OnDataSourceChanged(e)
     End Sub
