@@ -205,6 +205,22 @@ Public Class JobsTests
             Assert.Equal(1, pump.cBFSupplyList.Count)
             Save(screen)
             Assert.DoesNotContain(supply.ID.ToString(), File.ReadAllText(screen.DataFile))
+            ' The first of two rows is removed while its category cell is being edited: the row that
+            ' moves into its place keeps its category and item.
+            screen.Click("baseNavigatorBreastPump", "&Edit")
+            screen.Click("btnAddRow")
+            screen.PickInCell(grid, 0, "Pump Kits")
+            screen.PickInCell(grid, 1, "Double Pump Kit")
+            Dim kit As cBFSupply = pump.cBFSupplyList(1)
+            grid.CurrentCell = grid.Rows(0).Cells(0)
+            grid.BeginEdit(True)
+            ScreenFixture.AnswerNextMessageBox(DialogResult.Yes)
+            screen.Click("btnRemoveRow")
+            Save(screen)
+            saved = ShellApplication.CreateWorkItem(screen.DataFile).Services.Get(Of IClinicServicesDataModuleService)().BenefitFamily.CurrentParticipants(0).cPregnancyList(1).cBreastPumpList(0).cBFSupplyList.Single()
+            Assert.Equal(kit.ID, saved.ID)
+            Assert.Equal(kit.CategoryId, saved.CategoryId)
+            Assert.Equal(kit.NSIT_ID, saved.NSIT_ID)
         End Using
     End Sub
 

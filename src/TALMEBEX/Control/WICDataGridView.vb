@@ -78,6 +78,20 @@ Public Class WICDataGridView
         MyBase.OnCurrentCellChanged(e)
     End Sub
 
+    ''' <summary>
+    ''' Mono moves the current cell off a removed row only after its item has left the source, so
+    ''' rows and items then stand at different indexes: the row's open edit is cancelled instead of
+    ''' written into the item that took its place, and no edit begins until the row is gone.
+    ''' </summary>
+    Protected Overrides Function SetCurrentCellAddressCore(ByVal columnIndex As Integer, ByVal rowIndex As Integer, ByVal setAnchorCellAddress As Boolean, ByVal validateCurrentCell As Boolean, ByVal throughMouseClick As Boolean) As Boolean
+        If IsCurrentCellInEditMode AndAlso RemovingRow() Then CancelEdit()
+        Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
+    End Function
+
+    Public Overrides Function BeginEdit(ByVal selectAll As Boolean) As Boolean
+        Return Not RemovingRow() AndAlso MyBase.BeginEdit(selectAll)
+    End Function
+
     ''' <summary>Combo columns get the combo cell that maps values to their display texts.</summary>
     Protected Overrides Sub OnColumnAdded(ByVal e As DataGridViewColumnEventArgs)
         If TypeOf e.Column Is DataGridViewComboBoxColumn AndAlso Not TypeOf e.Column.CellTemplate Is ComboBoxCell Then e.Column.CellTemplate = New ComboBoxCell()
@@ -156,6 +170,11 @@ Public Class WICDataGridView
     Private Sub SourceCurrentChanged(ByVal sender As Object, ByVal e As EventArgs)
         _currentItemReporter.Watch(_source)
     End Sub
+
+    ''' <summary>Whether the source has dropped an item whose row the grid still holds.</summary>
+    Private Function RemovingRow() As Boolean
+        Return _source IsNot Nothing AndAlso _source.Count < RowCount
+    End Function
 
     Private Sub UpdateButtons()
         If _addRowButton IsNot Nothing Then _addRowButton.Enabled = Not [ReadOnly] AndAlso _rowValid
