@@ -184,6 +184,10 @@ Public Class JobsTests
             screen.Click("baseNavigatorBreastPump", "&Edit")
             screen.Click("btnAddRow")
             Assert.Equal(2, pump.cBFSupplyList.Count)
+            ' A save refused for the blank row leaves the grid showing the pump's rows.
+            ScreenFixture.AnswerNextMessageBox(DialogResult.OK)
+            Save(screen)
+            Assert.Equal("Breastfeeding Supplies / Nursing Pads", grid.Rows(0).Cells(0).FormattedValue & " / " & grid.Rows(0).Cells(1).FormattedValue)
             Assert.Equal(1, grid.CurrentRow.Index)
             Assert.Equal(New String() {"", "Breastfeeding Supplies", "Pump Kits"}, screen.PickInCell(grid, 0, "Pump Kits"))
             Assert.Equal(New String() {"Single Pump Kit", "Double Pump Kit"}, screen.PickInCell(grid, 1, "Single Pump Kit"))  ' the local agency's: the clinic has none of this category

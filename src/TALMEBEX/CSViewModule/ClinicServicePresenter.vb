@@ -93,7 +93,11 @@ Namespace TALMEBEX.CSViewModule
             Return True
         End Function
 
+        ''' <summary>
+        ''' The save is prepared only when it is made, so a refused save leaves the screen as it was.
+        ''' </summary>
         Protected Sub SaveBenefitFamily()
+            PrepareToSave()
             DataModuleService.SaveBenefitFamily()
         End Sub
 
@@ -111,11 +115,10 @@ Namespace TALMEBEX.CSViewModule
         End Sub
 
         ''' <summary>
-        ''' Prepares the save, then saves: always, or with onlyWhenChanged only when the family has
-        ''' changes. Returns whether the caller may go on.
+        ''' Saves: always, or with onlyWhenChanged only when the family has changes. Returns whether
+        ''' the caller may go on.
         ''' </summary>
         Public Function CheckAndSave(ByVal onlyWhenChanged As Boolean) As Boolean
-            PrepareToSave()
             If onlyWhenChanged AndAlso Not DataModuleService.HasChanges Then Return True
             Return Save()
         End Function
